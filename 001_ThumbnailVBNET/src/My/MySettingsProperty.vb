@@ -1,0 +1,20 @@
+Option Strict On
+Option Explicit On
+
+
+Namespace My
+    
+    <Global.Microsoft.VisualBasic.HideModuleNameAttribute(),  _
+     Global.System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
+    Friend Module MySettingsProperty
+        
+        <Global.System.ComponentModel.Design.HelpKeywordAttribute("My.Settings")>  _
+        Friend ReadOnly Property Settings() As My.MySettings
+            Get
+                ' Every access returns the same synchronized shared instance, so all callers share
+                ' one settings object.
+                Return My.MySettings.Default
+            End Get
+        End Property
+    End Module
+End Namespace
