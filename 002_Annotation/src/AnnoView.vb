@@ -678,7 +678,6 @@ Public Class AnnoView
           ' This view is removed from viewList whatever SaveAs returns.
           SaveAs(sfd.FileName, sfd.FilterIndex)
           myDoc.viewList.Remove(Me)
-          Me.MdiParent = Nothing
         ElseIf result = DialogResult.Cancel Then
           ' Cancelling the file dialog keeps the form open, just like Cancel in the first
           ' prompt.

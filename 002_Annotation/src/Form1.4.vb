@@ -870,5 +870,8 @@ Partial Public Class Form1
         ToolBar.Visible = Not (ToolBar.Visible)
 
     End Sub
+    Private Sub MenuVToolBar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuVToolBar.Click, MenuVToolBar1.Click
+        ProcToolBar()
+    End Sub
 
 End Class

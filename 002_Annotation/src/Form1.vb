@@ -1,7 +1,6 @@
 Imports System.IO
 Imports System.Runtime.InteropServices
 Imports System.Drawing.Printing
-Imports Interop.BIDISPLib
 
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form

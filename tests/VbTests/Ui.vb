@@ -26,6 +26,7 @@ Public Module Ui
             t.Stop()
             t.Dispose()
         End Try
+        If done < steps.Length Then Console.Error.WriteLine("DRIVE: " & String.Join(",", Application.OpenForms.Cast(Of Form).Select(Function(x) x.GetType().Name & ":" & x.Visible)))
         Assert.Equal(steps.Length, done)
     End Sub
 
@@ -82,6 +83,27 @@ Public Module Ui
             If inner IsNot Nothing Then Return inner
         Next
         Return Nothing
+    End Function
+
+    ''' <summary>A step that answers a file dialog: the filter (counted from 1, 0 keeps it), the path, then Open or Save.</summary>
+    Public Function ChooseFile(path As String, Optional filterIndex As Integer = 0) As Func(Of Form, Boolean)
+        Return Function(f)
+                   Dim owner As FieldInfo = f.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance)
+                   Dim dialog As FileDialog = If(owner Is Nothing, Nothing, TryCast(owner.GetValue(f), FileDialog))
+                   If dialog Is Nothing Then Return False
+                   If filterIndex > 0 Then Field(Of ComboBox)(dialog, "fileTypeComboBox").SelectedIndex = filterIndex - 1
+                   Field(Of ComboBox)(dialog, "fileNameComboBox").Text = path
+                   Field(Of Button)(dialog, "openSaveButton").PerformClick()
+                   Return True
+               End Function
+    End Function
+
+    Public Function Field(Of T)(owner As Object, name As String) As T
+        Dim type As Type = owner.GetType()
+        While type.GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance) Is Nothing
+            type = type.BaseType
+        End While
+        Return CType(type.GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(owner), T)
     End Function
 
     ''' <summary>A new folder under the temp folder holding the given test images.</summary>

@@ -1,0 +1,25 @@
+''' <summary>
+''' Halftones the active image to black and white: each cell becomes one dot as large as the cell
+''' is dark.
+''' </summary>
+Public Class FormHalftone
+    Inherits System.Windows.Forms.Form
+    Public pparent As Form1 'the parent window
+
+    Public Sub New()
+        MyBase.New()
+        InitializeComponent()
+    End Sub
+
+    Private Sub ButtonOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonOK.Click
+        Dim view As AnnoView = pparent.ActiveMdiChild
+        Dim oBIDIB As Object = CreateObject("BIDIB.BIDIBCtrl.1")
+        Dim lDIB As Long = oBIDIB.HalftoneDIB(view.Tiff.hDib, CShort(editCell.Value))
+        oBIDIB = Nothing
+        If lDIB <> 0 Then
+            view.Tiff.hDib = lDIB
+            view.GetDocument().isDirty = True
+        End If
+        Me.Close()
+    End Sub
+End Class

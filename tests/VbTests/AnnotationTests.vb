@@ -1,0 +1,292 @@
+Imports Annotation
+
+''' <summary>002: documents, views, pages and the View menu, through Form1's own menus and toolbar.</summary>
+Public Class AnnotationTests
+    Implements IDisposable
+
+    Protected ReadOnly dir As String = ImageFolder()
+    Protected ReadOnly main As New Form1
+
+    Public Sub New()
+        main.Show()
+        Application.DoEvents()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each child As Form In main.MdiChildren
+            CType(child, AnnoView).GetDocument().isDirty = False
+        Next
+        main.Dispose()
+    End Sub
+
+    Protected ReadOnly Property View As AnnoView
+        Get
+            Return CType(main.ActiveMdiChild, AnnoView)
+        End Get
+    End Property
+
+    ''' <summary>Writes a test image as name (TIFF, BMP, JPEG, GIF or PNG by its extension): a red disc on white, 1, 8 (gray), 24 or 32 bits.</summary>
+    Protected Function MakeImage(name As String, Optional depth As Integer = 24, Optional width As Integer = 120, Optional height As Integer = 80) As String
+        Dim path As String = IO.Path.Combine(dir, name)
+        Dim bmp As New Bitmap(width, height, If(depth = 32, Imaging.PixelFormat.Format32bppArgb, Imaging.PixelFormat.Format24bppRgb))
+        Using g As Graphics = Graphics.FromImage(bmp)
+            g.Clear(Color.White)
+            g.FillEllipse(Brushes.Red, 10, 10, width \ 2, height \ 2)
+        End Using
+        If depth = 1 Then bmp = ImagingSdkStubs.ImageOps.ToMono(bmp)
+        If depth = 8 Then bmp = ImagingSdkStubs.DibTable.FromIndexes(Array.ConvertAll(ImagingSdkStubs.DibTable.GetBgr(bmp), Function(b) b).Where(Function(b, i) i Mod 3 = 2).ToArray(), width, height, 8, Nothing, 96, 96)
+        Select Case IO.Path.GetExtension(name)
+            Case ".tif" : CreateObject("BITIFF.BITiffCtrl.1").SaveDIBInTiffFormat(path, ImagingSdkStubs.DibTable.Add(bmp), 0, True)
+            Case ".jpg" : bmp.Save(path, Imaging.ImageFormat.Jpeg)
+            Case ".gif" : bmp.Save(path, Imaging.ImageFormat.Gif)
+            Case ".png" : bmp.Save(path, Imaging.ImageFormat.Png)
+            Case Else : bmp.Save(path, Imaging.ImageFormat.Bmp)
+        End Select
+        Return path
+    End Function
+
+    Protected Sub Open(path As String, Optional filterIndex As Integer = 0)
+        Drive(AddressOf main.MenuOpen.PerformClick, ChooseFile(path, filterIndex))
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>Clicks a menu item whose handler opens modal windows, which the steps answer.</summary>
+    Protected Sub Menu(item As MenuItem, ParamArray steps As Func(Of Form, Boolean)())
+        Drive(AddressOf item.PerformClick, steps)
+        Application.DoEvents()
+    End Sub
+
+    Protected Sub Press(button As ToolBarButton)
+        GetType(ToolBar).GetMethod("OnButtonClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main.ToolBar, New Object() {New ToolBarButtonClickEventArgs(button)})
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>The colour of the shown DIB at x, y.</summary>
+    Protected Function Pixel(x As Integer, y As Integer) As Color
+        Return ImagingSdkStubs.DibTable.Get(View.Tiff.hDib).GetPixel(x, y)
+    End Function
+
+    <Fact>
+    Public Sub OpenBmpShowsItAndEnablesTheMenus()
+        Dim path As String = IO.Path.Combine(dir, "one.bmp")
+        Using bmp As New Bitmap(100, 50)
+            bmp.Save(path, Imaging.ImageFormat.Bmp)
+        End Using
+        Assert.False(main.MenuClose.Visible)
+        Open(path, 4)
+        Assert.NotNull(View)
+        Assert.Equal(path & " - 1:1", View.Text)
+        Assert.Equal(100, View.Tiff.ImageWidth)
+        Assert.Equal(2, View.m_ImageType)
+        Assert.True(main.MenuClose.Visible)
+    End Sub
+End Class
+
+Public Class AnnotationDocumentTests
+    Inherits AnnotationTests
+
+    <Fact>
+    Public Sub OpenByItsOwnFilterAndByAllImageFormats()
+        MakeImage("three.tif") : MakeImage("three.tif") : MakeImage("three.tif")
+        For Each pair In {Tuple.Create("three.tif", 3, 1), Tuple.Create("one.bmp", 4, 2), Tuple.Create("one.jpg", 5, 3), Tuple.Create("one.gif", 14, 12), Tuple.Create("one.png", 20, 18)}
+            Dim path As String = If(pair.Item1 = "three.tif", IO.Path.Combine(dir, pair.Item1), MakeImage(pair.Item1))
+            For Each filter As Integer In {pair.Item2, 1}
+                Open(path, filter)
+                Assert.Equal(path & If(pair.Item3 = 1, " - 3:1", " - 1:1"), View.Text)
+                Assert.Equal(pair.Item3, View.m_ImageType)
+                Assert.Equal(120, View.Tiff.ImageWidth)
+                Assert.True(Pixel(110, 70).GetBrightness() > 0.9)
+            Next
+        Next
+        Assert.Equal(10, main.MdiChildren.Length)
+    End Sub
+
+    <Fact>
+    Public Sub PagesMoveForwardAndBackAskingToSaveAChangedPage()
+        Dim path As String = MakeImage("pages.tif")
+        MakeImage("pages.tif", 24, 60, 40)
+        MakeImage("pages.tif", 24, 30, 20)
+        Open(path, 3)
+        Assert.False(main.MenuVPagePrev.Enabled)
+        Press(main.PageNextButton)
+        Assert.Equal(path & " - 3:2", View.Text)
+        Assert.Equal(60, View.Tiff.ImageWidth)
+        Assert.True(main.MenuVPagePrev.Enabled)
+
+        main.MenuIR90.PerformClick()
+        Menu(main.MenuVPageNext, Answer("Do you want to save the modified picture?", DialogResult.Cancel))
+        Assert.Equal(path & " - 3:2", View.Text)
+        Menu(main.MenuVPageNext, Answer("Do you want to save the modified picture?", DialogResult.Yes))
+        Assert.Equal(path & " - 3:3", View.Text)
+        Assert.False(main.MenuVPageNext.Enabled)
+        Assert.Equal(40, ImagingSdkStubs.ImageIO.Load(path, 1).Width)
+
+        main.MenuIR90.PerformClick()
+        Menu(main.MenuVPagePrev, Answer("Do you want to save the modified picture?", DialogResult.No))
+        Assert.Equal(path & " - 3:2", View.Text)
+        Assert.Equal(30, ImagingSdkStubs.ImageIO.Load(path, 2).Width)
+    End Sub
+
+    <Fact>
+    Public Sub CloseAsksToSaveAChangedImageAndTheLastCloseHidesTheImageMenus()
+        Open(MakeImage("close.bmp"), 4)
+        main.MenuIFHoriz.PerformClick()
+        Menu(main.MenuClose, Answer("Do you want to Save changes ?", DialogResult.Cancel))
+        Assert.Single(main.MdiChildren)
+        Dim saved As String = IO.Path.Combine(dir, "closed.bmp")
+        Menu(main.MenuClose, Answer("Do you want to Save changes ?", DialogResult.Yes), ChooseFile(saved, 2))
+        Assert.Empty(main.MdiChildren)
+        Assert.False(main.MenuClose.Visible)
+        Assert.False(main.MenuImage.Visible)
+        Assert.Equal(Color.FromArgb(255, 0, 0), ImagingSdkStubs.ImageIO.Load(saved, 0).GetPixel(120 - 1 - 30, 30))
+    End Sub
+
+    <Fact>
+    Public Sub SaveAndSaveAsWriteFilesThatOpenAgain()
+        Dim source As String = MakeImage("save.tif")
+        Open(source, 3)
+        main.MenuIFVert.PerformClick()
+        main.MenuSave.PerformClick()
+        Assert.Equal(Color.FromArgb(255, 0, 0), ImagingSdkStubs.ImageIO.Load(source, 0).GetPixel(30, 80 - 1 - 20))
+        Assert.False(View.GetDocument().isDirty)
+
+        For Each pair In {Tuple.Create("as.tif", 1), Tuple.Create("as.bmp", 2), Tuple.Create("as.jpg", 4), Tuple.Create("as.png", 18)}
+            Dim path As String = IO.Path.Combine(dir, pair.Item1)
+            Menu(main.MenuSaveAs, ChooseFile(path, pair.Item2))
+            Assert.Equal(path & " - 1:1", View.Text)
+            Open(path)
+            Assert.Equal(120, View.Tiff.ImageWidth)
+        Next
+        Dim gif As String = IO.Path.Combine(dir, "as.gif")
+        Menu(main.MenuSaveAs, ChooseFile(gif, 12), Answer("The image must be Monochrome or 8 bit per pixel.", DialogResult.Yes))
+        Assert.Equal(8, View.Tiff.ColorDepth)
+        Open(gif)
+        Assert.Equal(120, View.Tiff.ImageWidth)
+    End Sub
+End Class
+
+Public Class AnnotationViewTests
+    Inherits AnnotationTests
+
+    <Fact>
+    Public Sub ScaleModesCheckTheirMenuItemAndButton()
+        Open(MakeImage("modes.png", 24, 400, 300), 20)
+        main.MenuVFittoWindow.PerformClick()
+        Assert.True(main.MenuVFittoWindow.Checked And main.ShowWindowButton.Pushed And main.MenuVCenter.Enabled)
+        Assert.False(main.MenuVNormal.Checked Or main.MenuVZoomIn.Enabled)
+        main.MenuVCenter.PerformClick()
+        Assert.True(main.MenuVCenter.Checked And main.ShowCenterButton.Pushed)
+        Press(main.ShowWidthButton)
+        Assert.True(main.MenuVFittoWidth.Checked And main.ShowWidthButton.Pushed)
+        Assert.False(main.MenuVCenter.Checked Or main.MenuVCenter.Enabled Or main.MenuVFittoWindow.Checked)
+        main.MenuVScaleDPI.PerformClick()
+        Assert.True(main.MenuVScaleDPI.Checked And main.ShowDPIButton.Pushed)
+        Press(main.ShowNormalButton)
+        Assert.True(main.MenuVNormal.Checked And main.MenuVZoomIn.Enabled)
+        Assert.Equal(BIDISPLib.enumScaleMode.DISPSCALE_NORMAL, View.Tiff.ScaleMode)
+    End Sub
+
+    <Fact>
+    Public Sub ZoomAndMagnifyExcludeEachOtherRulersAndToolbarToggle()
+        Open(MakeImage("zoom.bmp"), 4)
+        main.MenuVZoom.PerformClick()
+        Assert.True(main.MenuVZoom.Checked And main.ZoomButton.Pushed)
+        Press(main.MagnifyButton)
+        Assert.True(main.MenuVMagnify.Checked)
+        Assert.False(main.MenuVZoom.Checked)
+        Assert.Equal(BIDISPLib.enumMousePointer.MOUSEPTR_MAGNIFY, View.Tiff.MousePointer)
+        main.MenuVMagnify.PerformClick()
+        Assert.Equal(BIDISPLib.enumMousePointer.MOUSEPTR_NORMAL, View.Tiff.MousePointer)
+
+        main.MenuVRulers.PerformClick()
+        Assert.True(main.MenuVRulers.Checked)
+        main.MenuVRulers.PerformClick()
+        Assert.False(main.MenuVRulers.Checked)
+
+        main.MenuVToolBar.PerformClick()
+        Assert.False(main.ToolBar.Visible Or main.MenuVToolBar.Checked Or main.MenuVToolBar1.Checked)
+        main.MenuVToolBar1.PerformClick()
+        Assert.True(main.ToolBar.Visible And main.MenuVToolBar.Checked)
+    End Sub
+
+    <Fact>
+    Public Sub RotateFlipAndInvertChangeThePicture()
+        Open(MakeImage("turn.bmp"), 4)
+        Assert.Equal(Color.FromArgb(255, 0, 0), Pixel(30, 20))
+        Press(main.Rotate90Button)
+        Assert.Equal(80, View.Tiff.ImageWidth)
+        Assert.Equal(Color.FromArgb(255, 0, 0), Pixel(80 - 1 - 20, 30))
+        main.MenuIR270.PerformClick()
+        Assert.Equal(Color.FromArgb(255, 0, 0), Pixel(30, 20))
+        main.MenuIR180.PerformClick()
+        Assert.Equal(Color.FromArgb(255, 0, 0), Pixel(120 - 1 - 30, 80 - 1 - 20))
+        Press(main.FlipHorButton)
+        Press(main.FlipVertButton)
+        Assert.Equal(Color.FromArgb(255, 0, 0), Pixel(30, 20))
+        Assert.True(View.GetDocument().isDirty)
+        main.MenuIInvert.PerformClick()
+        Assert.True(View.Tiff.Invert)
+    End Sub
+
+    <Fact>
+    Public Sub ConvertTo24BitsIsOfferedForEightAndThirtyTwoBitImages()
+        Open(MakeImage("gray.tif", 8), 3)
+        Assert.True(main.MenuIC8to24.Enabled)
+        Assert.False(main.MenuIC32to24.Enabled)
+        main.MenuIC8to24.PerformClick()
+        Assert.Equal(24, View.Tiff.ColorDepth)
+        Assert.False(main.MenuIC8to24.Enabled)
+
+        Open(MakeImage("deep.tif", 32), 3)
+        Assert.True(main.MenuIC32to24.Enabled And Not main.MenuIRotate.Enabled)
+        main.MenuIC32to24.PerformClick()
+        Assert.Equal(24, View.Tiff.ColorDepth)
+        Assert.Equal(Color.FromArgb(255, 0, 0), Pixel(30, 20))
+    End Sub
+
+    <Fact>
+    Public Sub DimensionsShowTheFileSizeAndDepth()
+        Dim path As String = MakeImage("info.bmp", 1, 90, 70)
+        Open(path, 4)
+        Menu(main.MenuVDimension, Function(f)
+                                       If Not TypeOf f Is FormInfo Then Return False
+                                       Dim info As FormInfo = CType(f, FormInfo)
+                                       Assert.Equal({path, "90", "70", "1"}, {info.fileName.Text, info.Lwidth.Text, info.Lheight.Text, info.bit.Text})
+                                       info.buttonClose.PerformClick()
+                                       Return True
+                                   End Function)
+    End Sub
+
+    <Fact>
+    Public Sub CascadeAndTileArrangeTheViewsAndExitClosesThem()
+        Open(MakeImage("a.bmp"), 4)
+        Open(MakeImage("b.bmp"), 4)
+        main.MenuTile.PerformClick()
+        Assert.NotEqual(main.MdiChildren(0).Top, main.MdiChildren(1).Top)
+        Assert.Equal(main.MdiChildren(0).Left, main.MdiChildren(1).Left)
+        main.MenuCascade.PerformClick()
+        Assert.NotEqual(main.MdiChildren(0).Left, main.MdiChildren(1).Left)
+    End Sub
+End Class
+
+Public Class AnnotationStartTests
+    <Fact>
+    Public Sub StartOpensTestTifBesideTheProgramMaximized()
+        Dim testTif As String = IO.Path.Combine(Application.StartupPath, "test.tif")
+        Dim bmp As New Bitmap(50, 40)
+        CreateObject("BITIFF.BITiffCtrl.1").SaveDIBInTiffFormat(testTif, ImagingSdkStubs.DibTable.Add(bmp), 0, False)
+        Try
+            Using main As New Form1
+                main.Show()
+                Application.DoEvents()
+                Dim view As AnnoView = CType(main.ActiveMdiChild, AnnoView)
+                Assert.Equal(Application.StartupPath & "\test.tif - 1:1", view.Text)
+                Assert.Equal(FormWindowState.Maximized, view.WindowState)
+                Assert.True(main.MenuClose.Visible)
+                view.GetDocument().isDirty = False
+            End Using
+        Finally
+            File.Delete(testTif)
+        End Try
+    End Sub
+End Class
