@@ -110,7 +110,7 @@ Public Class Form1
 
             Case 3             'Image event (preview image of the next file is ready to display)
 
-                Dim BmpHandler = CInt(ThumbBrowser.GetEventBitmapHandler(e.thumbnailBrowserHandler))
+                Dim BmpHandler = CLng(ThumbBrowser.GetEventBitmapHandler(e.thumbnailBrowserHandler))
 
                 Dim bmp As Bitmap = Bitmap.FromHbitmap((New IntPtr(BmpHandler)))
 
