@@ -98,18 +98,18 @@ namespace ImagingSdkStubs
         }
 
         /// <summary>
-        /// An indexed bitmap (1 or 8 bits) from one palette index a pixel; palette null gives
-        /// black and white for 1 bit and a gray ramp for 8 bits.
+        /// An indexed bitmap (1, 4 or 8 bits) from one palette index a pixel; palette null gives
+        /// black and white for 1 bit and a gray ramp for 4 and 8 bits.
         /// </summary>
         public static Bitmap FromIndexes(byte[] idx, int width, int height, int bits, Color[] palette, float dpiX, float dpiY)
         {
-            var fmt = bits == 1 ? PixelFormat.Format1bppIndexed : PixelFormat.Format8bppIndexed;
+            var fmt = bits == 1 ? PixelFormat.Format1bppIndexed : bits == 4 ? PixelFormat.Format4bppIndexed : PixelFormat.Format8bppIndexed;
             var dst = new Bitmap(width, height, fmt);
             dst.SetResolution(Dpi(dpiX), Dpi(dpiY));
             var pal = dst.Palette;
             for (int i = 0; i < pal.Entries.Length; i++)
             {
-                int v = bits == 1 ? i * 255 : i;
+                int v = bits == 1 ? i * 255 : bits == 4 ? i * 17 : i;
                 pal.Entries[i] = palette != null && i < palette.Length ? palette[i] : Color.FromArgb(v, v, v);
             }
             dst.Palette = pal;
@@ -127,6 +127,10 @@ namespace ImagingSdkStubs
                         {
                             row[x >> 3] |= (byte)(0x80 >> (x & 7));
                         }
+                    }
+                    else if (bits == 4)
+                    {
+                        row[x >> 1] |= (byte)(v << ((x & 1) == 0 ? 4 : 0));
                     }
                     else
                     {
