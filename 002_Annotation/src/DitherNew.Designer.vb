@@ -40,7 +40,6 @@ Partial Class DitherNew
         Me.comboMatrix.Location = New System.Drawing.Point(100, 16)
         Me.comboMatrix.Size = New System.Drawing.Size(140, 21)
         Me.comboMatrix.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.comboMatrix.Items.AddRange(New Object() {"4 x 4", "8 x 8"})
         Me.comboMatrix.Name = "comboMatrix"
         Me.comboMatrix.TabIndex = 1
         '

@@ -10,18 +10,19 @@ Public Class DitherNew
     Public Sub New()
         MyBase.New()
         InitializeComponent()
-        comboMatrix.SelectedIndex = 0
     End Sub
 
     Private Sub DitherNew_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.Text = If(mode, "Clustered-Dot Dithering", "Dispersed-Dot Dithering")
+        comboMatrix.Items.AddRange(If(mode, New Object() {"4 x 4", "6 x 6", "8 x 8"}, New Object() {"2 x 2", "4 x 4", "8 x 8"}))
+        comboMatrix.SelectedIndex = 1
     End Sub
 
     Private Sub ButtonOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonOK.Click
         Dim view As AnnoView = pparent.ActiveMdiChild
         Dim oBI As Object = CreateObject("BIIMAGE.BIImageCtrl.1")
-        ' Matrices 1 and 2 are clustered-dot 4x4 and 8x8, 3 and 4 dispersed-dot 4x4 and 8x8.
-        Dim lDIB As Long = oBI.DitherOrdered(view.Tiff.hDib, CShort(If(mode, 1, 3) + comboMatrix.SelectedIndex))
+        ' Matrices 0 to 2 are the clustered-dot ones, 3 to 5 the dispersed-dot ones, smallest first.
+        Dim lDIB As Long = oBI.DitherOrdered(view.Tiff.hDib, CShort(If(mode, 0, 3) + comboMatrix.SelectedIndex))
         oBI = Nothing
         If lDIB <> 0 Then
             view.Tiff.hDib = lDIB

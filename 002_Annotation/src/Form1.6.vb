@@ -278,10 +278,10 @@ Partial Public Class Form1
                         c3 = " - CMY_M"
                         c4 = " - CMY_Y"
                     Case 4
-                        c2 = " - CMYK_M"
-                        c3 = " - CMYK_Y"
-                        c4 = " - CMYK_K"
-                        ch4 = " - CMYK_C"
+                        c2 = " - CMYK_C"
+                        c3 = " - CMYK_M"
+                        c4 = " - CMYK_Y"
+                        ch4 = " - CMYK_K"
                     Case 5
                         c2 = " - YIQ_Y"
                         c3 = " - YIQ_I"
