@@ -290,3 +290,15 @@ Public Class AnnotationStartTests
         End Try
     End Sub
 End Class
+
+Public Class AnnotationPrintTests
+    Inherits AnnotationTests
+
+    <Fact>
+    Public Sub PrinterSetupListsTheInstalledPrintersAndPrintWithoutOneSaysHowToInstallIt()
+        Open(MakeImage("print.bmp"), 4)
+        Menu(main.MenuItem10, Ui.Click(Of frmPrinterChoose)("OK", Sub(f) Assert.Equal(Printing.PrinterSettings.InstalledPrinters.Count, f.comboBox1.Items.Count)))
+        ' The build machine has no printer.
+        Menu(main.MenuPrint, Answer("Before you can print, you need to install a printer.", DialogResult.OK))
+    End Sub
+End Class
