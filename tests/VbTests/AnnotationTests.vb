@@ -163,6 +163,22 @@ Public Class AnnotationDocumentTests
         Open(gif)
         Assert.Equal(120, View.Tiff.ImageWidth)
     End Sub
+
+    <Fact>
+    Public Sub AcquireOpensTheScannedPageAsANewUntitledDocument()
+        main.MenuAcquire.PerformClick()
+        Application.DoEvents()
+        Assert.Equal("Untitled - 1:1", View.Text)
+        Assert.Equal(850, View.Tiff.ImageWidth)
+        Assert.True(main.MenuClose.Visible)
+        main.MenuAcquire.PerformClick()
+        Assert.Equal(2, main.MdiChildren.Length)
+    End Sub
+
+    <Fact>
+    Public Sub SelectTwainSourceShowsTheSourceDialog()
+        Menu(main.MenuSelectTWAIN, Click(Of Form)("Select", Sub(f) Assert.Equal(AxBITWAINLib.AxBiTwain.SourceName, FindControl(Of ListBox)(f).SelectedItem)))
+    End Sub
 End Class
 
 Public Class AnnotationViewTests
