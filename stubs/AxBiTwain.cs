@@ -126,7 +126,7 @@ namespace AxBITWAINLib
             }
         }
 
-        private static void SelectSource()
+        private void SelectSource()
         {
             using (var form = new Form { Text = "Select Source", FormBorderStyle = FormBorderStyle.FixedDialog, ClientSize = new Size(260, 130), StartPosition = FormStartPosition.CenterParent })
             {
@@ -138,7 +138,7 @@ namespace AxBITWAINLib
                 form.Controls.AddRange(new Control[] { list, ok, cancel });
                 form.AcceptButton = ok;
                 form.CancelButton = cancel;
-                form.ShowDialog();
+                form.ShowDialog(FindForm());
             }
         }
 
