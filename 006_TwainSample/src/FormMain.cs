@@ -219,8 +219,8 @@ namespace TwainSample
 		}
 
 		/// <summary>
-		/// iNumOfPages pages come to memory and go into TIFF in iCompression: all in szFile when
-		/// bMultiPage is set, else one file a page.
+		/// The feeder gives iNumOfPages pages to memory, which go into TIFF in iCompression: all in
+		/// szFile when bMultiPage is set, else one file a page.
 		/// </summary>
 		private void btnSWBatch_Click(object sender, System.EventArgs e)
 		{
@@ -233,7 +233,7 @@ namespace TwainSample
 				for (int i = 1; i <= m_params.iNumOfPages; i++)
 				{
 					string file = m_params.bMultiPage ? m_params.szFile : PageFile(m_params.szFile, i);
-					Acquire(null, m_params.bFeederEnabled);
+					Acquire(null, true);
 					if (!tiff.SaveDIBInTiffFormat(file, m_hDib, m_params.iCompression, m_params.bMultiPage && i > 1))
 					{
 						MessageBox.Show("Cannot write " + file, "TWAIN Sample", MessageBoxButtons.OK, MessageBoxIcon.Error);
@@ -249,8 +249,9 @@ namespace TwainSample
 		}
 
 		/// <summary>
-		/// Hands the settings to the source and scans one page: to file (in iFileFormat) when one is
-		/// named, else to memory. Returns the page's DIB, or 0 for a page written to file or failed.
+		/// Hands the settings to the source and scans one page, from the feeder or the flatbed: to
+		/// file (in iFileFormat) when one is named, else to memory. Returns the page's DIB, or 0 for
+		/// a page written to file or failed.
 		/// </summary>
 		private long Acquire(string file, bool feeder)
 		{
