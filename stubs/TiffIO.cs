@@ -284,6 +284,53 @@ namespace ImagingSdkStubs
             return true;
         }
 
+        /// <summary>
+        /// The CCITT data (one strip, first bit in the high bit) of a page made black and white,
+        /// coded as the SDK code says (206 Group 3 1D, 207 Group 3 2D, 208 Group 4).
+        /// </summary>
+        public static byte[] EncodeCcitt(Bitmap bmp, int sdkCode)
+        {
+            var ms = new MemoryStream();
+            using (Tiff tif = Tiff.ClientOpen("ccitt", "w", ms, new TiffStream()))
+            {
+                WritePage(tif, bmp, sdkCode, 0, 1);
+                tif.WriteDirectory();
+            }
+            using (Tiff tif = Tiff.ClientOpen("ccitt", "r", new MemoryStream(ms.ToArray()), new TiffStream()))
+            {
+                var raw = new byte[tif.RawStripSize(0)];
+                tif.ReadRawStrip(0, raw, 0, raw.Length);
+                return raw;
+            }
+        }
+
+        /// <summary>A black and white bitmap from CCITT data that starts at offset, as EncodeCcitt gives it.</summary>
+        public static Bitmap DecodeCcitt(byte[] data, int offset, int width, int height, int sdkCode, float dpi)
+        {
+            var ms = new MemoryStream();
+            using (Tiff tif = Tiff.ClientOpen("ccitt", "w", ms, new TiffStream()))
+            {
+                tif.SetField(TiffTag.IMAGEWIDTH, width);
+                tif.SetField(TiffTag.IMAGELENGTH, height);
+                tif.SetField(TiffTag.BITSPERSAMPLE, 1);
+                tif.SetField(TiffTag.PHOTOMETRIC, Photometric.MINISWHITE);
+                tif.SetField(TiffTag.ROWSPERSTRIP, height);
+                tif.SetField(TiffTag.XRESOLUTION, dpi);
+                tif.SetField(TiffTag.YRESOLUTION, dpi);
+                tif.SetField(TiffTag.COMPRESSION, FromSdk(sdkCode));
+                if (sdkCode == 206 || sdkCode == 207)
+                {
+                    tif.SetField(TiffTag.GROUP3OPTIONS, sdkCode == 207 ? Group3Opt.ENCODING2D : 0);
+                }
+                tif.WriteRawStrip(0, data, offset, data.Length - offset);
+                tif.WriteDirectory();
+            }
+            using (Tiff tif = Tiff.ClientOpen("ccitt", "r", new MemoryStream(ms.ToArray()), new TiffStream()))
+            {
+                return ReadCurrent(tif).Image;
+            }
+        }
+
         /// <summary>The SDK code that rewrites a page the way it was read.</summary>
         public static int ToSdk(Compression c)
         {
