@@ -166,7 +166,6 @@ Partial Class FormInsertMove
         'ButtonOK
         '
         Me.ButtonOK.AccessibleRole = System.Windows.Forms.AccessibleRole.None
-        Me.ButtonOK.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.ButtonOK.Location = New System.Drawing.Point(368, 48)
         Me.ButtonOK.Name = "ButtonOK"
         Me.ButtonOK.TabIndex = 8

@@ -76,7 +76,7 @@ Public Class FormInsertMove
         Else
             m_bIsFast = False
         End If
-        Me.Close()
+        Me.DialogResult = DialogResult.OK
     End Sub
 
 End Class
