@@ -635,11 +635,11 @@ Public Class AnnoView
           objJpegFile = Nothing
 
       End Select
-      ' On success m_ImageType takes the SaveAs filter number, and Save later switches on that
-      ' value.
+      ' On success m_ImageType takes the type Save switches on: the SaveAs filter number, less one
+      ' for filters 3 to 7 (Save has no 32-bit bitmap entry, which becomes a plain bitmap).
       If ok Then
         GetDocument().isDirty = False
-        m_ImageType = filter
+        m_ImageType = If(filter >= 3 And filter <= 7, filter - 1, filter)
         ' Saving as TIFF to the file already open appends a page. For example, with 3 pages the
         ' count becomes 4, the current index 3, and the title ends in "4:4".
         If (filter = 1) And (GetDocument.szFileName = fileName) Then
@@ -650,6 +650,7 @@ Public Class AnnoView
           ' Any other successful save makes the new file the document, with one page shown as
           ' "1:1".
           GetDocument().szFileName = fileName
+          Tiff.FileName = fileName
           m_nNumOfPages = 1
           m_nCurrentImage = 0
           SetTitle()
