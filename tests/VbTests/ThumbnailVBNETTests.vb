@@ -26,7 +26,7 @@ Public Class ThumbnailVBNETTests
     Public Sub OkWithASelectionListsItsPathOkWithNoneSaysSoCancelSaysNothing()
         Dim old As String = Directory.GetCurrentDirectory()
         Dim dir As String = ImageFolder("one.png", "two.bmp")
-        File.WriteAllText(Path.Combine(dir, "notes.txt"), "not an image")
+        File.WriteAllText(Path.Combine(dir, "notes.dat"), "not an image")
         Try
             Directory.SetCurrentDirectory(dir)
             Dim chosen As String = Nothing
