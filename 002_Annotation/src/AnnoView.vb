@@ -677,7 +677,7 @@ Public Class AnnoView
         result = sfd.ShowDialog()
         If result = DialogResult.OK Then
           ' This view is removed from viewList whatever SaveAs returns.
-          SaveAs(sfd.FileName, sfd.FilterIndex)
+          SaveAs(sfd.FileName, New Integer() {1, 2, 4, 5}(sfd.FilterIndex - 1))
           myDoc.viewList.Remove(Me)
         ElseIf result = DialogResult.Cancel Then
           ' Cancelling the file dialog keeps the form open, just like Cancel in the first

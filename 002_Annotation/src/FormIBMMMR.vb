@@ -1,14 +1,13 @@
 ''' <summary>Asks for the IBM MMR compression of a saved file; nCompType is the TIFF compression code.</summary>
 Public Class FormIBMMMR
-    Inherits System.Windows.Forms.Form
-    Public nCompType As Short
+    Inherits FormCCITT
 
     Public Sub New()
         MyBase.New()
-        InitializeComponent()
-    End Sub
-
-    Private Sub ButtonOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonOK.Click
-        nCompType = If(RBGroup31D.Checked, 206, If(RBGroup32D.Checked, 207, 208))
+        Text = "IBM MMR Compression"
+        RBGroup31D.Text = "Modified Huffman (1D)"
+        RBGroup32D.Text = "Modified READ (2D)"
+        RBGroup4.Text = "Modified Modified READ"
+        RBGroup4.Checked = True
     End Sub
 End Class

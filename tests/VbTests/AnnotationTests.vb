@@ -133,12 +133,14 @@ Public Class AnnotationDocumentTests
         main.MenuIFHoriz.PerformClick()
         Menu(main.MenuClose, Answer("Do you want to Save changes ?", DialogResult.Cancel))
         Assert.Single(main.MdiChildren)
-        Dim saved As String = IO.Path.Combine(dir, "closed.bmp")
-        Menu(main.MenuClose, Answer("Do you want to Save changes ?", DialogResult.Yes), ChooseFile(saved, 2))
+        Dim saved As String = IO.Path.Combine(dir, "closed.jpg")
+        Menu(main.MenuClose, Answer("Do you want to Save changes ?", DialogResult.Yes), ChooseFile(saved, 3))
         Assert.Empty(main.MdiChildren)
         Assert.False(main.MenuClose.Visible)
         Assert.False(main.MenuImage.Visible)
-        Assert.Equal(Color.FromArgb(255, 0, 0), ImagingSdkStubs.ImageIO.Load(saved, 0).GetPixel(120 - 1 - 30, 30))
+        Assert.Equal(New Byte() {&HFF, &HD8}, File.ReadAllBytes(saved).Take(2))
+        Dim flipped As Color = ImagingSdkStubs.ImageIO.Load(saved, 0).GetPixel(120 - 1 - 30, 30)
+        Assert.True(flipped.R > 200 And flipped.G < 60)
     End Sub
 
     <Fact>
