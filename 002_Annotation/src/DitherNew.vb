@@ -20,14 +20,8 @@ Public Class DitherNew
 
     Private Sub ButtonOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonOK.Click
         Dim view As AnnoView = pparent.ActiveMdiChild
-        Dim oBI As Object = CreateObject("BIIMAGE.BIImageCtrl.1")
         ' Matrices 0 to 2 are the clustered-dot ones, 3 to 5 the dispersed-dot ones, smallest first.
-        Dim lDIB As Long = oBI.DitherOrdered(view.Tiff.hDib, CShort(If(mode, 0, 3) + comboMatrix.SelectedIndex))
-        oBI = Nothing
-        If lDIB <> 0 Then
-            view.Tiff.hDib = lDIB
-            view.GetDocument().isDirty = True
-        End If
+        ReplaceDib(pparent, CreateObject("BIIMAGE.BIImageCtrl.1").DitherOrdered(view.Tiff.hDib, CShort(If(mode, 0, 3) + comboMatrix.SelectedIndex)))
         Me.Close()
     End Sub
 End Class

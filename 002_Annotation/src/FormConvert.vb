@@ -13,13 +13,7 @@ Public Class FormConvert
 
     Private Sub ButtonOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonOK.Click
         Dim view As AnnoView = pparent.ActiveMdiChild
-        Dim oBIDIB As Object = CreateObject("BIDIB.BIDIBCtrl.1")
-        Dim lDIB As Long = oBIDIB.ConvertMonoToGray(view.Tiff.hDib, CShort(editFactor.Value))
-        oBIDIB = Nothing
-        If lDIB <> 0 Then
-            view.Tiff.hDib = lDIB
-            view.GetDocument().isDirty = True
-        End If
+        ReplaceDib(pparent, CreateObject("BIDIB.BIDIBCtrl.1").ConvertMonoToGray(view.Tiff.hDib, CShort(editFactor.Value)))
         Me.Close()
     End Sub
 End Class

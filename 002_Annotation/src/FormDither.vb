@@ -13,13 +13,7 @@ Public Class FormDither
     Private Sub ButtonOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonOK.Click
         Dim methods() As String = {"DitherFS4", "DitherJJN", "DitherStucki", "DitherBurkes", "DitherSierra", "DitherSA", "DitherSmooth", "DitherSharp"}
         Dim view As AnnoView = pparent.ActiveMdiChild
-        Dim oBI As Object = CreateObject("BIIMAGE.BIImageCtrl.1")
-        Dim lDIB As Long = CallByName(oBI, methods(comboMethod.SelectedIndex), CallType.Method, view.Tiff.hDib, CShort(comboBits.Text))
-        oBI = Nothing
-        If lDIB <> 0 Then
-            view.Tiff.hDib = lDIB
-            view.GetDocument().isDirty = True
-        End If
+        ReplaceDib(pparent, CallByName(CreateObject("BIIMAGE.BIImageCtrl.1"), methods(comboMethod.SelectedIndex), CallType.Method, view.Tiff.hDib, CShort(comboBits.Text)))
         Me.Close()
     End Sub
 End Class

@@ -13,13 +13,7 @@ Public Class FormHalftone
 
     Private Sub ButtonOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonOK.Click
         Dim view As AnnoView = pparent.ActiveMdiChild
-        Dim oBIDIB As Object = CreateObject("BIDIB.BIDIBCtrl.1")
-        Dim lDIB As Long = oBIDIB.HalftoneDIB(view.Tiff.hDib, CShort(editCell.Value))
-        oBIDIB = Nothing
-        If lDIB <> 0 Then
-            view.Tiff.hDib = lDIB
-            view.GetDocument().isDirty = True
-        End If
+        ReplaceDib(pparent, CreateObject("BIDIB.BIDIBCtrl.1").HalftoneDIB(view.Tiff.hDib, CShort(editCell.Value)))
         Me.Close()
     End Sub
 End Class

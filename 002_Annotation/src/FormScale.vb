@@ -16,13 +16,7 @@ Public Class FormScale
 
     Private Sub ButtonOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonOK.Click
         Dim view As AnnoView = pparent.ActiveMdiChild
-        Dim oBIDIB As Object = CreateObject("BIDIB.BIDIBCtrl.1")
-        Dim lDIB As Long = oBIDIB.ScaleDIB(view.Tiff.hDib, 1, CInt(editWidth.Value), CInt(editHeight.Value))
-        oBIDIB = Nothing
-        If lDIB <> 0 Then
-            view.Tiff.hDib = lDIB
-            view.GetDocument().isDirty = True
-        End If
+        ReplaceDib(pparent, CreateObject("BIDIB.BIDIBCtrl.1").ScaleDIB(view.Tiff.hDib, 1, CInt(editWidth.Value), CInt(editHeight.Value)))
         Me.Close()
     End Sub
 End Class

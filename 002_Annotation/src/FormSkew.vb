@@ -10,13 +10,7 @@ Public Class FormSkew
 
     Private Sub ButtonOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonOK.Click
         Dim view As AnnoView = pparent.ActiveMdiChild
-        Dim oBIDIB As Object = CreateObject("BIDIB.BIDIBCtrl.1")
-        Dim lDIB As Long = oBIDIB.SkewDIB(view.Tiff.hDib, CShort(editAngle.Value))
-        oBIDIB = Nothing
-        If lDIB <> 0 Then
-            view.Tiff.hDib = lDIB
-            view.GetDocument().isDirty = True
-        End If
+        ReplaceDib(pparent, CreateObject("BIDIB.BIDIBCtrl.1").SkewDIB(view.Tiff.hDib, CShort(editAngle.Value)))
         Me.Close()
     End Sub
 End Class
