@@ -1,7 +1,7 @@
 Imports Annotation
 
 ''' <summary>002: documents, views, pages and the View menu, through Form1's own menus and toolbar.</summary>
-Public Class AnnotationTests
+Public MustInherit Class AnnotationTests
     Implements IDisposable
 
     Protected ReadOnly dir As String = ImageFolder()
@@ -65,21 +65,6 @@ Public Class AnnotationTests
     Protected Function Pixel(x As Integer, y As Integer) As Color
         Return ImagingSdkStubs.DibTable.Get(View.Tiff.hDib).GetPixel(x, y)
     End Function
-
-    <Fact>
-    Public Sub OpenBmpShowsItAndEnablesTheMenus()
-        Dim path As String = IO.Path.Combine(dir, "one.bmp")
-        Using bmp As New Bitmap(100, 50)
-            bmp.Save(path, Imaging.ImageFormat.Bmp)
-        End Using
-        Assert.False(main.MenuClose.Visible)
-        Open(path, 4)
-        Assert.NotNull(View)
-        Assert.Equal(path & " - 1:1", View.Text)
-        Assert.Equal(100, View.Tiff.ImageWidth)
-        Assert.Equal(2, View.m_ImageType)
-        Assert.True(main.MenuClose.Visible)
-    End Sub
 End Class
 
 Public Class AnnotationDocumentTests
@@ -88,12 +73,14 @@ Public Class AnnotationDocumentTests
     <Fact>
     Public Sub OpenByItsOwnFilterAndByAllImageFormats()
         MakeImage("three.tif") : MakeImage("three.tif") : MakeImage("three.tif")
+        Assert.False(main.MenuClose.Visible Or main.MenuImage.Visible)
         For Each pair In {Tuple.Create("three.tif", 3, 1), Tuple.Create("one.bmp", 4, 2), Tuple.Create("one.jpg", 5, 3), Tuple.Create("one.gif", 14, 12), Tuple.Create("one.png", 20, 18)}
             Dim path As String = If(pair.Item1 = "three.tif", IO.Path.Combine(dir, pair.Item1), MakeImage(pair.Item1))
             For Each filter As Integer In {pair.Item2, 1}
                 Open(path, filter)
                 Assert.Equal(path & If(pair.Item3 = 1, " - 3:1", " - 1:1"), View.Text)
                 Assert.Equal(pair.Item3, View.m_ImageType)
+                Assert.True(main.MenuClose.Visible And main.MenuImage.Visible)
                 Assert.Equal(120, View.Tiff.ImageWidth)
                 Assert.True(Pixel(110, 70).GetBrightness() > 0.9)
             Next
@@ -284,6 +271,9 @@ Public Class AnnotationViewTests
         Assert.Equal(main.MdiChildren(0).Left, main.MdiChildren(1).Left)
         main.MenuCascade.PerformClick()
         Assert.NotEqual(main.MdiChildren(0).Left, main.MdiChildren(1).Left)
+        main.MenuExit.PerformClick()
+        Application.DoEvents()
+        Assert.Empty(main.MdiChildren)
     End Sub
 End Class
 
