@@ -38,14 +38,6 @@ namespace ImagingSdkStubs
             }
         }
 
-        public static void Free(long handle)
-        {
-            lock (table)
-            {
-                table.Remove(handle);
-            }
-        }
-
         /// <summary>Bits per pixel as the SDK reports them: 1, 4, 8, 16, 24 or 32.</summary>
         public static int Depth(Bitmap bmp)
         {

@@ -18,7 +18,6 @@ namespace ImagingSdkStubs
         {
             public Bitmap Image;
             public Compression Compression;
-            public Dictionary<TiffTag, string> Text = new Dictionary<TiffTag, string>();
         }
 
         static TiffIO()
@@ -153,20 +152,6 @@ namespace ImagingSdkStubs
                 dpiY = yr[0].ToFloat() * unit;
             }
             var page = new Page { Compression = comp };
-            foreach (TiffTag t in new[] { TiffTag.PAGENAME, TiffTag.SOFTWARE, TiffTag.IMAGEDESCRIPTION })
-            {
-                FieldValue[] v = tif.GetField(t);
-                if (v != null)
-                {
-                    page.Text[t] = v[0].ToString();
-                }
-            }
-            FieldValue[] pn = tif.GetField(TiffTag.PAGENUMBER);
-            if (pn != null)
-            {
-                page.Text[TiffTag.PAGENUMBER] = pn[0].ToInt() + "/" + pn[1].ToInt();
-            }
-
             bool indexed = spp == 1 && (bps == 1 || (bps == 8 && comp != Compression.JPEG && comp != Compression.OJPEG))
                 && (photo == Photometric.MINISWHITE || photo == Photometric.MINISBLACK || photo == Photometric.PALETTE);
             if (indexed)
@@ -257,7 +242,7 @@ namespace ImagingSdkStubs
         /// Writes pages to a file as one TIFF. sdkCodes holds the SDK compression code of each
         /// page; CCITT codes turn a page into black and white first, JPEG a 1-bit page into gray.
         /// </summary>
-        public static bool WriteAll(string path, IList<Bitmap> images, IList<int> sdkCodes, Action<Tiff, int> extraTags = null)
+        public static bool WriteAll(string path, IList<Bitmap> images, IList<int> sdkCodes)
         {
             string tmp = path + ".tmp";
             using (var tif = Open(tmp, "w"))
@@ -269,10 +254,6 @@ namespace ImagingSdkStubs
                 for (int i = 0; i < images.Count; i++)
                 {
                     WritePage(tif, images[i], sdkCodes[i], i, images.Count);
-                    if (extraTags != null)
-                    {
-                        extraTags(tif, i);
-                    }
                     if (!tif.WriteDirectory())
                     {
                         return false;
