@@ -225,11 +225,11 @@ namespace AxBIDISPLib
         public void UpdateControl(int left, int top, int right, int bottom)
         {
             Size size = Shown();
-            AutoScrollMinSize = scaleMode == enumScaleMode.DISPSCALE_FITIN_WINDOW ? Size.Empty : size + new Size(Margin(), Margin());
+            AutoScrollMinSize = scaleMode == enumScaleMode.DISPSCALE_FITIN_WINDOW ? Size.Empty : size + new Size(RulerMargin(), RulerMargin());
             Invalidate();
         }
 
-        private int Margin()
+        private int RulerMargin()
         {
             return rulers == enumRulers.DISPRULER_NONE ? 0 : RulerSize;
         }
@@ -242,7 +242,7 @@ namespace AxBIDISPLib
             {
                 return Size.Empty;
             }
-            float w = Math.Max(1, ClientSize.Width - Margin()), h = Math.Max(1, ClientSize.Height - Margin());
+            float w = Math.Max(1, ClientSize.Width - RulerMargin()), h = Math.Max(1, ClientSize.Height - RulerMargin());
             float scale;
             switch (scaleMode)
             {
@@ -267,11 +267,11 @@ namespace AxBIDISPLib
         private Rectangle ImageRect()
         {
             Size size = Shown();
-            int x = Margin(), y = Margin();
+            int x = RulerMargin(), y = RulerMargin();
             if (alignment == enumAlignment.DISPALIGN_CENTER)
             {
-                x += Math.Max(0, (ClientSize.Width - Margin() - size.Width) / 2);
-                y += Math.Max(0, (ClientSize.Height - Margin() - size.Height) / 2);
+                x += Math.Max(0, (ClientSize.Width - RulerMargin() - size.Width) / 2);
+                y += Math.Max(0, (ClientSize.Height - RulerMargin() - size.Height) / 2);
             }
             return new Rectangle(new Point(x + AutoScrollPosition.X, y + AutoScrollPosition.Y), size);
         }
