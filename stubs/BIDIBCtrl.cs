@@ -96,7 +96,7 @@ namespace BIDIB
             {
                 g.InterpolationMode = mode == 0 ? InterpolationMode.NearestNeighbor : InterpolationMode.HighQualityBicubic;
                 g.PixelOffsetMode = PixelOffsetMode.Half;
-                g.DrawImage(src, new Rectangle(0, 0, width, height), 0, 0, src.Width, src.Height, GraphicsUnit.Pixel);
+                g.DrawImage(src, new Rectangle(0, 0, width, height));
             }
             return DibTable.Add(bmp);
         }

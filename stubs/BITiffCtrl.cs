@@ -66,7 +66,7 @@ namespace BITIFF
             {
                 return Fail(2);
             }
-            var page = new TiffIO.Page { Image = bmp, Compression = TiffIO.FromSdk(compression) };
+            var page = new TiffIO.Page { Image = bmp, Code = compression };
             if (replace && index < pages.Count)
             {
                 pages[index] = page;
@@ -103,7 +103,7 @@ namespace BITIFF
             foreach (TiffIO.Page p in pages)
             {
                 images.Add(p.Image);
-                codes.Add(TiffIO.ToSdk(p.Compression));
+                codes.Add(p.Code);
             }
             try
             {

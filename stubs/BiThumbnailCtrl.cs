@@ -50,7 +50,7 @@ namespace BITHUMBNAIL
         {
         }
 
-        /// <summary>Files are listed by name, whatever the order asked for.</summary>
+        /// <summary>Files are listed in the order the directory gives them, whatever the order asked for.</summary>
         public void SetSortBy(int index, int sortBy)
         {
         }

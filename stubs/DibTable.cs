@@ -38,7 +38,7 @@ namespace ImagingSdkStubs
             }
         }
 
-        /// <summary>Bits per pixel as the SDK reports them: 1, 4, 8, 16, 24 or 32.</summary>
+        /// <summary>Bits per pixel as the SDK reports them: 1, 4, 8, 16, 24, 32 or 48 (64 counts as 32).</summary>
         public static int Depth(Bitmap bmp)
         {
             return Image.GetPixelFormatSize(bmp.PixelFormat) == 64 ? 32 : Image.GetPixelFormatSize(bmp.PixelFormat);
@@ -174,6 +174,12 @@ namespace ImagingSdkStubs
         /// <summary>A copy that keeps the pixel format (indexed formats included) and resolution.</summary>
         public static Bitmap Copy(Bitmap src)
         {
+            if (Depth(src) <= 8)
+            {
+                // libgdiplus's Clone fills the last columns of an indexed image with junk.
+                Color[] pal;
+                return FromIndexes(GetIndexes(src, out pal), src.Width, src.Height, Depth(src), pal, src.HorizontalResolution, src.VerticalResolution);
+            }
             var dst = src.Clone(new Rectangle(0, 0, src.Width, src.Height), src.PixelFormat);
             dst.SetResolution(Dpi(src.HorizontalResolution), Dpi(src.VerticalResolution));
             return dst;

@@ -64,6 +64,11 @@ namespace ImagingSdkStubs
                 using (var img = new Bitmap(ms))
                 {
                     Bitmap copy = DibTable.Copy(img);
+                    if (bytes.Length >= 46 && bytes[0] == 'B' && bytes[1] == 'M' && BitConverter.ToInt32(bytes, 14) >= 40)
+                    {
+                        // libgdiplus reports 0 dpi for BMP: the header holds pixels per metre.
+                        copy.SetResolution(DibTable.Dpi((float)Math.Round(BitConverter.ToInt32(bytes, 38) * 0.0254)), DibTable.Dpi((float)Math.Round(BitConverter.ToInt32(bytes, 42) * 0.0254)));
+                    }
                     return copy;
                 }
             }

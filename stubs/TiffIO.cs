@@ -13,11 +13,11 @@ namespace ImagingSdkStubs
 
     public static class TiffIO
     {
-        /// <summary>One page as read from a file, with the compression it was written with.</summary>
+        /// <summary>One page as read from a file, with the SDK code of the compression it was written with.</summary>
         public class Page
         {
             public Bitmap Image;
-            public Compression Compression;
+            public int Code;
         }
 
         static TiffIO()
@@ -151,7 +151,16 @@ namespace ImagingSdkStubs
                 dpiX = xr[0].ToFloat() * unit;
                 dpiY = yr[0].ToFloat() * unit;
             }
-            var page = new Page { Compression = comp };
+            int code = ToSdk(comp);
+            if (code == 203 && Int(tif, TiffTag.PREDICTOR, 1) == (int)Predictor.HORIZONTAL)
+            {
+                code = 204;
+            }
+            if (code == 206 && (Int(tif, TiffTag.GROUP3OPTIONS, 0) & (int)Group3Opt.ENCODING2D) != 0)
+            {
+                code = 207;
+            }
+            var page = new Page { Code = code };
             bool indexed = spp == 1 && (bps == 1 || (bps == 8 && comp != Compression.JPEG && comp != Compression.OJPEG))
                 && (photo == Photometric.MINISWHITE || photo == Photometric.MINISBLACK || photo == Photometric.PALETTE);
             if (indexed)
@@ -240,7 +249,7 @@ namespace ImagingSdkStubs
 
         /// <summary>
         /// Writes pages to a file as one TIFF. sdkCodes holds the SDK compression code of each
-        /// page; CCITT codes turn a page into black and white first, JPEG a 1-bit page into gray.
+        /// page; CCITT codes turn a page into black and white first, JPEG writes a page under 8 bits as LZW.
         /// </summary>
         public static bool WriteAll(string path, IList<Bitmap> images, IList<int> sdkCodes)
         {
@@ -312,8 +321,8 @@ namespace ImagingSdkStubs
             }
         }
 
-        /// <summary>The SDK code that rewrites a page the way it was read.</summary>
-        public static int ToSdk(Compression c)
+        /// <summary>The SDK code of a LibTiff compression, without the predictor and 2-D options.</summary>
+        private static int ToSdk(Compression c)
         {
             switch (c)
             {

@@ -98,11 +98,16 @@ namespace CsTests
         {
             string file = Path.Combine(dir, "batch.tif");
             Command("Software Batch Scan...",
-                Click<FormBatchScan>("Browse..."),
+                Click<FormBatchScan>("Browse...", f => Choose(f, "rdBW", "CCITT Group 3 2D")),
                 ChooseFile(file),
                 Click<FormBatchScan>("OK", f => Set(f, "EDTNUMIMGS", "3")));
             Assert.Single(Directory.GetFiles(dir));
-            Assert.Equal(new[] { Compression.CCITTFAX4, Compression.CCITTFAX4, Compression.CCITTFAX4 }, TiffIO.ReadAll(file).Select(p => p.Compression).ToArray());
+            Assert.Equal(new[] { 207, 207, 207 }, TiffIO.ReadAll(file).Select(p => p.Code).ToArray());
+            using (Tiff tif = Tiff.Open(file, "r"))
+            {
+                Assert.Equal(Compression.CCITTFAX3, (Compression)tif.GetField(TiffTag.COMPRESSION)[0].ToInt());
+                Assert.Equal(Group3Opt.ENCODING2D, (Group3Opt)tif.GetField(TiffTag.GROUP3OPTIONS)[0].ToInt() & Group3Opt.ENCODING2D);
+            }
         }
 
         [Fact]
@@ -112,15 +117,19 @@ namespace CsTests
                 Click<FormBatchScan>("Browse...", f =>
                 {
                     Field<CheckBox>(f, "chkMultiPage").Checked = false;
-                    Choose(f, "rdGray", "Pack Bits");
+                    Choose(f, "rdGray", "LZW Differential");
                 }),
                 ChooseFile(Path.Combine(dir, "batch.tif")),
                 Click<FormBatchScan>("OK", f => Set(f, "EDTNUMIMGS", "2")));
             foreach (string name in new[] { "batch1.tif", "batch2.tif" })
             {
                 TiffIO.Page page = TiffIO.ReadAll(Path.Combine(dir, name)).Single();
-                Assert.Equal(Compression.PACKBITS, page.Compression);
+                Assert.Equal(204, page.Code);
                 Assert.Equal(8, DibTable.Depth(page.Image));
+                using (Tiff tif = Tiff.Open(Path.Combine(dir, name), "r"))
+                {
+                    Assert.Equal(Predictor.HORIZONTAL, (Predictor)tif.GetField(TiffTag.PREDICTOR)[0].ToInt());
+                }
             }
         }
 

@@ -50,6 +50,20 @@ Public Class AnnotationImageTests
         Assert.Equal(80, View.Tiff.ImageHeight)
         Menu(main.MenuISkew, Confirm(Of FormSkew)(Sub(d) d.editAngle.Value = 45))
         Assert.Equal(320, View.Tiff.ImageWidth)
+
+        ' One side kept: the whole picture squeezed or stretched, not cropped or padded.
+        For Each size As Size In {New Size(200, 75), New Size(400, 150)}
+            Open(MakeImage("wide.bmp", 24, 200, 150), 4)
+            Menu(main.MenuIScale, Confirm(Of FormScale)(Sub(d)
+                                                            d.editWidth.Value = size.Width
+                                                            d.editHeight.Value = size.Height
+                                                        End Sub))
+            Assert.Equal(size, New Size(View.Tiff.ImageWidth, View.Tiff.ImageHeight))
+            For Each p As Point In {New Point(100, 46), New Point(60, 14)}
+                Dim c As Color = Pixel(p.X * size.Width \ 200, p.Y * size.Height \ 150)
+                Assert.True(c.R > 200 And c.G < 60)
+            Next
+        Next
     End Sub
 
     <Fact>

@@ -186,6 +186,16 @@ Public Class AnnotationViewTests
         Assert.False(main.MenuVCenter.Checked Or main.MenuVCenter.Enabled Or main.MenuVFittoWindow.Checked)
         main.MenuVScaleDPI.PerformClick()
         Assert.True(main.MenuVScaleDPI.Checked And main.ShowDPIButton.Pushed)
+        ' A 48-dpi BMP (pixels per metre in its header) shows twice the size of a 96-dpi one.
+        Dim size As Size = View.Tiff.AutoScrollMinSize
+        Dim header As Byte() = File.ReadAllBytes(MakeImage("half.bmp", 24, 400, 300))
+        BitConverter.GetBytes(1890).CopyTo(header, 38)
+        BitConverter.GetBytes(1890).CopyTo(header, 42)
+        File.WriteAllBytes(IO.Path.Combine(dir, "half.bmp"), header)
+        Open(IO.Path.Combine(dir, "half.bmp"), 4)
+        main.MenuVScaleDPI.PerformClick()
+        Assert.Equal(size + size, View.Tiff.AutoScrollMinSize)
+        Press(main.ShowWidthButton)
         Press(main.ShowNormalButton)
         Assert.True(main.MenuVNormal.Checked And main.MenuVZoomIn.Enabled)
         Assert.Equal(BIDISPLib.enumScaleMode.DISPSCALE_NORMAL, View.Tiff.ScaleMode)
@@ -231,6 +241,16 @@ Public Class AnnotationViewTests
         Assert.True(View.GetDocument().isDirty)
         main.MenuIInvert.PerformClick()
         Assert.True(View.Tiff.Invert)
+
+        ' A 1-bit image whose sides are no multiple of 8 keeps its black pixels.
+        Dim path As String = MakeImage("mono.bmp", 1, 203, 150)
+        Dim black = Function(b As Bitmap) Enumerable.Range(0, 203 * 150).Count(Function(i) b.GetPixel(i Mod b.Width, i \ b.Width).R = 0)
+        Dim count As Integer = black(New Bitmap(path))
+        Open(path, 4)
+        For Each item As MenuItem In {Nothing, main.MenuIR90, main.MenuIR90, main.MenuIR270, main.MenuIFHoriz, main.MenuIFVert}
+            If item IsNot Nothing Then item.PerformClick()
+            Assert.Equal(count, black(ImagingSdkStubs.DibTable.Get(View.Tiff.hDib)))
+        Next
     End Sub
 
     <Fact>
