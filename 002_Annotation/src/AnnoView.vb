@@ -738,6 +738,8 @@ Public Class AnnoView
 
   Private Sub AnnoView_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
     bDoubleClick = False
+    ' Mono raises no MdiChildActivate when the user clicks another view.
+    mainWin.UpdateMenu()
   End Sub
 
   Private Sub AnnoView_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize

@@ -25,6 +25,8 @@ Partial Public Class Form1
             MdiChildren(0).Close()
         Next I
 
+        ' A child still open cancelled its closing; Mono's Application.Exit would close it anyway.
+        If MdiChildren.Length > 0 Then Return
         Application.Exit()
 
     End Sub
@@ -439,27 +441,27 @@ Partial Public Class Form1
         ' The 1-based FilterIndex of the chosen entry goes to OpenDocument, so the order of these
         ' entries is part of that call: 1 is all image formats, 2 all files, 3 TIFF. Adding or
         ' moving an entry shifts every later index.
-        Dim filters As String = "All Image Formats|*.TIF;*.TIFF;*.BMP;*.JPG;*.JPEG;*.CAL;*ICA;*.TXT;*.DCX;*.GIF;*.PCX;*.TGA;*.WMF;*.EMF;*.CLP;*.PNG;*.FAX|"
+        Dim filters As String = "All Image Formats|*.TIF;*.TIFF;*.BMP;*.JPG;*.JPEG;*.CAL;*ICA;*.TXT;*.DCX;*.GIF;*.PCX;*.TGA;*.WMF;*.EMF;*.CLP;*.PNG;*.FAX;*.tif;*.tiff;*.bmp;*.jpg;*.jpeg;*.cal;*ica;*.txt;*.dcx;*.gif;*.pcx;*.tga;*.wmf;*.emf;*.clp;*.png;*.fax|"
         filters += "All Files|*.*|"
-        filters += "TIFF File (*.TIF *.TIFF)|*.TIF;*.TIFF|"
-        filters += "Bitmap File (*.BMP)|*.BMP|"
-        filters += "JPEG File (*.JPG *.JPEG)|*.JPG;*.JPEG|"
-        filters += "CALS File (*.CAL)|*.CAL|"
-        filters += "CCITT File (*.RAW)|*.RAW|"
-        filters += "IBM MMR File (*.ICA)|*.ICA|"
-        filters += "Text File (*.TXT)|*.TXT|"
-        filters += "GammaLink TIFF File (*.TIF *.TIFF)|*.TIF;*.TIFF|"
-        filters += "Bicom/NMS TIFF File (*.TIF *.TIFF)|*.TIF;*.TIFF|"
-        filters += "Dialogic TIFF File (*.TIF *.TIFF)|*.TIF;*.TIFF|"
-        filters += "DCX File (*.DCX)|*.DCX|"
-        filters += "GIF File (*.GIF)|*.GIF|"
-        filters += "Paintbrush PCX File (*.PCX)|*.PCX|"
-        filters += "TGA File (*.TGA)|*.TGA|"
-        filters += "Windows Meta File (*.WMF)|*.WMF|"
-        filters += "Enhanced Meta File (*.EMF)|*.EMF|"
-        filters += "Clipboard File (*.CLP)|*.CLP|"
-        filters += "PNG File (*.PNG)|*.PNG|"
-        filters += "ColorFax File (*.FAX)|*.FAX"
+        filters += "TIFF File (*.TIF *.TIFF)|*.TIF;*.TIFF;*.tif;*.tiff|"
+        filters += "Bitmap File (*.BMP)|*.BMP;*.bmp|"
+        filters += "JPEG File (*.JPG *.JPEG)|*.JPG;*.JPEG;*.jpg;*.jpeg|"
+        filters += "CALS File (*.CAL)|*.CAL;*.cal|"
+        filters += "CCITT File (*.RAW)|*.RAW;*.raw|"
+        filters += "IBM MMR File (*.ICA)|*.ICA;*.ica|"
+        filters += "Text File (*.TXT)|*.TXT;*.txt|"
+        filters += "GammaLink TIFF File (*.TIF *.TIFF)|*.TIF;*.TIFF;*.tif;*.tiff|"
+        filters += "Bicom/NMS TIFF File (*.TIF *.TIFF)|*.TIF;*.TIFF;*.tif;*.tiff|"
+        filters += "Dialogic TIFF File (*.TIF *.TIFF)|*.TIF;*.TIFF;*.tif;*.tiff|"
+        filters += "DCX File (*.DCX)|*.DCX;*.dcx|"
+        filters += "GIF File (*.GIF)|*.GIF;*.gif|"
+        filters += "Paintbrush PCX File (*.PCX)|*.PCX;*.pcx|"
+        filters += "TGA File (*.TGA)|*.TGA;*.tga|"
+        filters += "Windows Meta File (*.WMF)|*.WMF;*.wmf|"
+        filters += "Enhanced Meta File (*.EMF)|*.EMF;*.emf|"
+        filters += "Clipboard File (*.CLP)|*.CLP;*.clp|"
+        filters += "PNG File (*.PNG)|*.PNG;*.png|"
+        filters += "ColorFax File (*.FAX)|*.FAX;*.fax"
         Dim ofile As New OpenFileDialog()
         ofile.Filter = filters
         ofile.FileName = ""

@@ -94,7 +94,7 @@ Partial Public Class Form1
         Dim MyDoc As AnnoDoc
         Dim szFileName As String = System.Windows.Forms.Application.StartupPath & "\test.tif"
         ' m_bLoaded is cleared before the document opens, so any Layout event raised while it
-        ' opens or maximizes cannot open test.tif a second time.
+        ' opens cannot open test.tif a second time.
         If m_bLoaded And File.Exists(szFileName) Then
             m_bLoaded = False
             ' Menu items are enabled here only when no child window is open yet.
@@ -103,7 +103,6 @@ Partial Public Class Form1
             End If
             MyDoc = CreateDocument()
             MyDoc.OpenDocument(szFileName, 1)
-            MyDoc.CurrentView.WindowState = FormWindowState.Maximized
             UpdateMenu()
         End If
     End Sub

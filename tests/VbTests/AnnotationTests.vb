@@ -118,6 +118,8 @@ Public Class AnnotationDocumentTests
     Public Sub CloseAsksToSaveAChangedImageAndTheLastCloseHidesTheImageMenus()
         Open(MakeImage("close.bmp"), 4)
         main.MenuIFHoriz.PerformClick()
+        Menu(main.MenuExit, Answer("Do you want to Save changes ?", DialogResult.Cancel))
+        Assert.True(main.Visible)
         Menu(main.MenuClose, Answer("Do you want to Save changes ?", DialogResult.Cancel))
         Assert.Single(main.MdiChildren)
         Dim saved As String = IO.Path.Combine(dir, "closed.jpg")
@@ -267,6 +269,17 @@ Public Class AnnotationViewTests
         main.MenuIC32to24.PerformClick()
         Assert.Equal(24, View.Tiff.ColorDepth)
         Assert.Equal(Color.FromArgb(255, 0, 0), Pixel(30, 20))
+
+        ' A click on another view (Mono's MdiClient.ActivateChild, which raises no MdiChildActivate) brings its menu states.
+        Dim deep As Form = View
+        Open(MakeImage("gray2.tif", 8), 3)
+        Dim gray As Form = View
+        Dim client As MdiClient = main.Controls.OfType(Of MdiClient)().Single()
+        For Each pair In {Tuple.Create(deep, False), Tuple.Create(gray, True)}
+            GetType(MdiClient).GetMethod("ActivateChild", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(client, {pair.Item1})
+            Application.DoEvents()
+            Assert.Equal(pair.Item2, main.MenuIC8to24.Enabled)
+        Next
     End Sub
 
     <Fact>
@@ -298,19 +311,40 @@ Public Class AnnotationViewTests
 End Class
 
 Public Class AnnotationStartTests
+    ''' <summary>The item as the window shows it (Mono's internal ActiveMenu: a copy of the menu under a maximized child).</summary>
+    Private Shared Function Shown(main As Form1, item As MenuItem) As MenuItem
+        Dim path As New Stack(Of String)
+        Dim at As Menu = item
+        While TypeOf at Is MenuItem
+            path.Push(CType(at, MenuItem).Text)
+            at = CType(at, MenuItem).Parent
+        End While
+        Dim shownMenu As Menu = CType(GetType(Form).GetProperty("ActiveMenu", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(main), Menu)
+        For Each text As String In path
+            shownMenu = shownMenu.MenuItems.Cast(Of MenuItem)().First(Function(m) m.Text = text)
+        Next
+        Return CType(shownMenu, MenuItem)
+    End Function
+
     <Fact>
-    Public Sub StartOpensTestTifBesideTheProgramMaximized()
+    Public Sub StartOpensTestTifBesideTheProgramWithMenusThatFollowIt()
         Dim testTif As String = IO.Path.Combine(Application.StartupPath, "test.tif")
-        Dim bmp As New Bitmap(50, 40)
-        CreateObject("BITIFF.BITiffCtrl.1").SaveDIBInTiffFormat(testTif, ImagingSdkStubs.DibTable.Add(bmp), 0, False)
+        Dim tiff As Object = CreateObject("BITIFF.BITiffCtrl.1")
+        For i As Integer = 1 To 3
+            tiff.SaveDIBInTiffFormat(testTif, ImagingSdkStubs.DibTable.Add(New Bitmap(50, 40, Imaging.PixelFormat.Format24bppRgb)), 0, i > 1)
+        Next
         Try
             Using main As New Form1
                 main.Show()
                 Application.DoEvents()
                 Dim view As AnnoView = CType(main.ActiveMdiChild, AnnoView)
-                Assert.Equal(Application.StartupPath & "\test.tif - 1:1", view.Text)
-                Assert.Equal(FormWindowState.Maximized, view.WindowState)
+                Assert.Equal(Application.StartupPath & "\test.tif - 3:1", view.Text)
                 Assert.True(main.MenuClose.Visible)
+                Assert.True(Shown(main, main.MenuVPageNext).Enabled And Shown(main, main.MenuIRotate).Enabled And Shown(main, main.MenuIHalftone).Enabled)
+                main.MenuVPageNext.PerformClick()
+                main.MenuVPageNext.PerformClick()
+                Assert.Equal(Application.StartupPath & "\test.tif - 3:3", view.Text)
+                Assert.False(Shown(main, main.MenuVPageNext).Enabled)
                 view.GetDocument().isDirty = False
             End Using
         Finally
