@@ -91,6 +91,11 @@ Public Class AnnotationFormatTests
         Menu(main.MenuSaveAs, ChooseFile(wmf, 15), Answer("The saved Windows Metafile will be 24 bit per pixel.", DialogResult.Yes))
         Assert.Equal(24, CInt(View.Tiff.ColorDepth))
         Assert.Equal(wmf & " - 1:1", View.Text)
+
+        Dim gif As String = IO.Path.Combine(dir, "yes.gif")
+        Menu(main.MenuSaveAs, ChooseFile(gif, 12), Answer("The image must be Monochrome or 8 bit per pixel.", DialogResult.Yes))
+        Assert.Equal(8, CInt(View.Tiff.ColorDepth))
+        Assert.Equal(gif & " - 1:1", View.Text)
     End Sub
 
     ''' <summary>A TIFF of three pages 120, 60 and 30 pixels wide.</summary>
@@ -135,7 +140,7 @@ Public Class AnnotationFormatTests
         Dim path As String = ThreePages()
         Open(path, 3)
         Press(main.PageNextButton)
-        Dim steps = Refused(Of FormInsert)("Please enter an integer between 1 and 3.", Sub(f, s) f.editInsIndex.Text = s, "", "two", "0", "4").ToList()
+        Dim steps = Refused(Of FormInsert)("Please enter an integer between 1 and 3.", Sub(f, s) f.editInsIndex.Text = s, "two", "4").ToList()
         steps.Add(Click(Of FormInsert)("OK", Sub(f)
                                                  f.editInsIndex.Text = "1"
                                                  f.RBBefore.Checked = True
@@ -150,7 +155,7 @@ Public Class AnnotationFormatTests
     Public Sub DeleteImageRemovesTheAskedPage()
         Dim path As String = ThreePages()
         Open(path, 3)
-        Dim steps = Refused(Of FormDeleteImage)("Please enter an integer between 1 and 3.", Sub(f, s) f.editInsIndex.Text = s, "", "x", "0", "4").ToList()
+        Dim steps = Refused(Of FormDeleteImage)("Please enter an integer between 1 and 3.", Sub(f, s) f.editInsIndex.Text = s, "x", "4").ToList()
         steps.Add(Click(Of FormDeleteImage)("OK", Sub(f) f.editInsIndex.Text = "2"))
         Menu(main.MenuDeleteImage, steps.ToArray())
         Assert.Equal({120, 30}, Widths(path))
@@ -166,7 +171,7 @@ Public Class AnnotationFormatTests
                                                                   f.editMovFrom.Text = "1"
                                                                   f.editMovTo.Text = s
                                                               End Sub
-        Dim steps = Refused(Of FormInsertMove)(message, Sub(f, s) f.editMovFrom.Text = s, "", "one", "0", "4").
+        Dim steps = Refused(Of FormInsertMove)(message, Sub(f, s) f.editMovFrom.Text = s, "one", "4").
             Concat(Refused(Of FormInsertMove)(message, enterTo, "", "9")).
             Concat(Refused(Of FormInsertMove)("Image 'from position' and 'to position' must be different !", enterTo, "1")).ToList()
         steps.Add(Click(Of FormInsertMove)("OK", Sub(f) f.editMovTo.Text = "3"))

@@ -5,29 +5,24 @@ Imports ImagingSdkStubs
 Public Class AnnotationImageTests
     Inherits AnnotationTests
 
-    ''' <summary>A step that sets up a dialog of type T and presses its OK (or Cancel) button.</summary>
-    Private Shared Function Confirm(Of T As Form)(Optional prepare As Action(Of T) = Nothing, Optional button As String = "OK") As Func(Of Form, Boolean)
-        Return Ui.Click(Of T)(button, prepare)
-    End Function
-
     ''' <summary>A step that types values into the adjustment dialog and confirms them.</summary>
     Private Shared Function Values(ParamArray numbers As Integer()) As Func(Of Form, Boolean)
-        Return Confirm(Of ValuesDialog)(Sub(d)
-                                            Dim fields As NumericUpDown() = d.Controls.OfType(Of NumericUpDown)().ToArray()
-                                            For i As Integer = 0 To numbers.Length - 1
-                                                fields(i).Value = numbers(i)
-                                            Next
-                                        End Sub)
+        Return Click(Of ValuesDialog)("OK", Sub(d)
+                                                Dim fields As NumericUpDown() = d.Controls.OfType(Of NumericUpDown)().ToArray()
+                                                For i As Integer = 0 To numbers.Length - 1
+                                                    fields(i).Value = numbers(i)
+                                                Next
+                                            End Sub)
     End Function
 
     <Fact>
     Public Sub DitherHalftoneScaleSkewAndGrayDialogsReplaceThePictureOnOk()
         Open(MakeImage("photo.bmp"), 4)
         Dim before As Long = View.Tiff.hDib
-        Menu(main.MenuIDither, Confirm(Of FormDither)(Nothing, "Cancel"))
+        Menu(main.MenuIDither, Click(Of FormDither)("Cancel"))
         Assert.Equal(before, View.Tiff.hDib)
         Assert.False(View.GetDocument().isDirty)
-        Menu(main.MenuIDither, Confirm(Of FormDither)(Sub(d) d.comboMethod.SelectedIndex = 2))
+        Menu(main.MenuIDither, Click(Of FormDither)("OK", Sub(d) d.comboMethod.SelectedIndex = 2))
         Assert.Equal(1, View.Tiff.ColorDepth)
         Assert.True(View.GetDocument().isDirty)
         Assert.Equal(Color.FromArgb(255, 255, 255), Pixel(110, 70))
@@ -35,29 +30,29 @@ Public Class AnnotationImageTests
 
         For Each item As MenuItem In {main.MenuClustered, main.MenuItem6}
             Open(MakeImage("gray.tif", 8), 3)
-            Menu(item, Confirm(Of DitherNew)())
+            Menu(item, Click(Of DitherNew)("OK"))
             Assert.Equal(1, View.Tiff.ColorDepth)
         Next
-        Menu(main.MenuICMonotoGray, Confirm(Of FormConvert)())
+        Menu(main.MenuICMonotoGray, Click(Of FormConvert)("OK"))
         Assert.Equal(8, View.Tiff.ColorDepth)
         Assert.Equal(60, View.Tiff.ImageWidth)
 
         Open(MakeImage("halftone.png"), 20)
-        Menu(main.MenuIHalftone, Confirm(Of FormHalftone)())
+        Menu(main.MenuIHalftone, Click(Of FormHalftone)("OK"))
         Assert.Equal(1, View.Tiff.ColorDepth)
-        Menu(main.MenuIScale, Confirm(Of FormScale)(Sub(d) d.editWidth.Value = 240))
+        Menu(main.MenuIScale, Click(Of FormScale)("OK", Sub(d) d.editWidth.Value = 240))
         Assert.Equal(240, View.Tiff.ImageWidth)
         Assert.Equal(80, View.Tiff.ImageHeight)
-        Menu(main.MenuISkew, Confirm(Of FormSkew)(Sub(d) d.editAngle.Value = 45))
+        Menu(main.MenuISkew, Click(Of FormSkew)("OK", Sub(d) d.editAngle.Value = 45))
         Assert.Equal(320, View.Tiff.ImageWidth)
 
         ' One side kept: the whole picture squeezed or stretched, not cropped or padded.
         For Each size As Size In {New Size(200, 75), New Size(400, 150)}
             Open(MakeImage("wide.bmp", 24, 200, 150), 4)
-            Menu(main.MenuIScale, Confirm(Of FormScale)(Sub(d)
-                                                            d.editWidth.Value = size.Width
-                                                            d.editHeight.Value = size.Height
-                                                        End Sub))
+            Menu(main.MenuIScale, Click(Of FormScale)("OK", Sub(d)
+                                                                d.editWidth.Value = size.Width
+                                                                d.editHeight.Value = size.Height
+                                                            End Sub))
             Assert.Equal(size, New Size(View.Tiff.ImageWidth, View.Tiff.ImageHeight))
             For Each p As Point In {New Point(100, 46), New Point(60, 14)}
                 Dim c As Color = Pixel(p.X * size.Width \ 200, p.Y * size.Height \ 150)
@@ -69,7 +64,7 @@ Public Class AnnotationImageTests
     <Fact>
     Public Sub AdjustmentsApplyTheValuesConfirmedInTheirDialog()
         Open(MakeImage("adjust.bmp"), 4)
-        Menu(main.MenuIBriContrast, Confirm(Of ValuesDialog)(Nothing, "Cancel"))
+        Menu(main.MenuIBriContrast, Click(Of ValuesDialog)("Cancel"))
         Assert.False(View.GetDocument().isDirty)
         Menu(main.MenuIBriContrast, Values(50, 0))
         Assert.True(Pixel(30, 20).G > 0 And Pixel(30, 20).R = 255)

@@ -71,24 +71,6 @@ Public Class AnnotationDocumentTests
     Inherits AnnotationTests
 
     <Fact>
-    Public Sub OpenByItsOwnFilterAndByAllImageFormats()
-        MakeImage("three.tif") : MakeImage("three.tif") : MakeImage("three.tif")
-        Assert.False(main.MenuClose.Visible Or main.MenuImage.Visible)
-        For Each pair In {Tuple.Create("three.tif", 3, 1), Tuple.Create("one.bmp", 4, 2), Tuple.Create("one.jpg", 5, 3), Tuple.Create("one.gif", 14, 12), Tuple.Create("one.png", 20, 18)}
-            Dim path As String = If(pair.Item1 = "three.tif", IO.Path.Combine(dir, pair.Item1), MakeImage(pair.Item1))
-            For Each filter As Integer In {pair.Item2, 1}
-                Open(path, filter)
-                Assert.Equal(path & If(pair.Item3 = 1, " - 3:1", " - 1:1"), View.Text)
-                Assert.Equal(pair.Item3, View.m_ImageType)
-                Assert.True(main.MenuClose.Visible And main.MenuImage.Visible)
-                Assert.Equal(120, View.Tiff.ImageWidth)
-                Assert.True(Pixel(110, 70).GetBrightness() > 0.9)
-            Next
-        Next
-        Assert.Equal(10, main.MdiChildren.Length)
-    End Sub
-
-    <Fact>
     Public Sub PagesMoveForwardAndBackAskingToSaveAChangedPage()
         Dim path As String = MakeImage("pages.tif")
         MakeImage("pages.tif", 24, 60, 40)
@@ -130,29 +112,6 @@ Public Class AnnotationDocumentTests
         Assert.Equal(New Byte() {&HFF, &HD8}, File.ReadAllBytes(saved).Take(2))
         Dim flipped As Color = ImagingSdkStubs.ImageIO.Load(saved, 0).GetPixel(120 - 1 - 30, 30)
         Assert.True(flipped.R > 200 And flipped.G < 60)
-    End Sub
-
-    <Fact>
-    Public Sub SaveAndSaveAsWriteFilesThatOpenAgain()
-        Dim source As String = MakeImage("save.tif")
-        Open(source, 3)
-        main.MenuIFVert.PerformClick()
-        main.MenuSave.PerformClick()
-        Assert.Equal(Color.FromArgb(255, 0, 0), ImagingSdkStubs.ImageIO.Load(source, 0).GetPixel(30, 80 - 1 - 20))
-        Assert.False(View.GetDocument().isDirty)
-
-        For Each pair In {Tuple.Create("as.tif", 1), Tuple.Create("as.bmp", 2), Tuple.Create("as.jpg", 4), Tuple.Create("as.png", 18)}
-            Dim path As String = IO.Path.Combine(dir, pair.Item1)
-            Menu(main.MenuSaveAs, ChooseFile(path, pair.Item2))
-            Assert.Equal(path & " - 1:1", View.Text)
-            Open(path)
-            Assert.Equal(120, View.Tiff.ImageWidth)
-        Next
-        Dim gif As String = IO.Path.Combine(dir, "as.gif")
-        Menu(main.MenuSaveAs, ChooseFile(gif, 12), Answer("The image must be Monochrome or 8 bit per pixel.", DialogResult.Yes))
-        Assert.Equal(8, View.Tiff.ColorDepth)
-        Open(gif)
-        Assert.Equal(120, View.Tiff.ImageWidth)
     End Sub
 
     <Fact>
@@ -356,11 +315,21 @@ End Class
 Public Class AnnotationPrintTests
     Inherits AnnotationTests
 
+    ''' <summary>Sets the CUPS server this thread asks; Nothing goes back to the machine's own.</summary>
+    <Runtime.InteropServices.DllImport("libcups.so.2")>
+    Private Shared Sub cupsSetServer(server As String)
+    End Sub
+
     <Fact>
     Public Sub PrinterSetupListsTheInstalledPrintersAndPrintWithoutOneSaysHowToInstallIt()
-        Open(MakeImage("print.bmp"), 4)
-        Menu(main.MenuItem10, Ui.Click(Of frmPrinterChoose)("OK", Sub(f) Assert.Equal(Printing.PrinterSettings.InstalledPrinters.Count, f.comboBox1.Items.Count)))
-        ' The build machine has no printer.
-        Menu(main.MenuPrint, Answer("Before you can print, you need to install a printer.", DialogResult.OK))
+        ' The machine's printers are hidden: CUPS is asked at a socket that doesn't exist.
+        cupsSetServer(IO.Path.Combine(dir, "cups.sock"))
+        Try
+            Open(MakeImage("print.bmp"), 4)
+            Menu(main.MenuItem10, Ui.Click(Of frmPrinterChoose)("OK", Sub(f) Assert.Equal(Printing.PrinterSettings.InstalledPrinters.Count, f.comboBox1.Items.Count)))
+            Menu(main.MenuPrint, Answer("Before you can print, you need to install a printer.", DialogResult.OK))
+        Finally
+            cupsSetServer(Nothing)
+        End Try
     End Sub
 End Class

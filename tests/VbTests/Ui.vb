@@ -26,7 +26,6 @@ Public Module Ui
             t.Stop()
             t.Dispose()
         End Try
-        If done < steps.Length Then Console.Error.WriteLine("DRIVE: " & String.Join(",", Application.OpenForms.Cast(Of Form).Select(Function(x) x.GetType().Name & ":" & x.Visible)))
         Assert.Equal(steps.Length, done)
     End Sub
 
