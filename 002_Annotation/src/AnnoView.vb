@@ -68,9 +68,6 @@ Public Class AnnoView
     newDib = Tiff.hDib
 
     If Not (newDib = 0) Then
-      ' isDirty is cleared before the format switch. It stays False even when a write fails, a
-      ' dialog is cancelled or the colour depth check returns early.
-      myDoc.isDirty = False
       Select Case m_ImageType
         Case 1, 8
           objTiffFile = CreateObject("BITIFF.BITiffCtrl.1")
@@ -213,8 +210,7 @@ Public Class AnnoView
     Dim compType As Short
 
     newDib = Tiff.hDib
-    ' A default extension is added only when the name has none. Filters 2 and 3 both get ".bmp",
-    ' and filter numbers not listed get no extension.
+    ' A default extension is added only when the name has none. Filters 2 and 3 both get ".bmp".
     If (System.IO.Path.GetExtension(fileName).Length = 0) Then
       Select Case filter
         Case 1
@@ -224,32 +220,34 @@ Public Class AnnoView
         Case 3
           fileName = fileName & ".bmp"
         Case 4
-          fileName = fileName & ".cal"
+          fileName = fileName & ".jpg"
         Case 5
-          fileName = fileName & ".raw"
+          fileName = fileName & ".cal"
         Case 6
-          fileName = fileName & ".ica"
+          fileName = fileName & ".raw"
         Case 7
-          fileName = fileName & ".tif"
+          fileName = fileName & ".ica"
         Case 8
           fileName = fileName & ".tif"
         Case 9
           fileName = fileName & ".tif"
         Case 10
-          fileName = fileName & ".dcx"
+          fileName = fileName & ".tif"
         Case 11
-          fileName = fileName & ".gif"
+          fileName = fileName & ".dcx"
         Case 12
-          fileName = fileName & ".pcx"
+          fileName = fileName & ".gif"
         Case 13
-          fileName = fileName & ".tga"
+          fileName = fileName & ".pcx"
         Case 14
-          fileName = fileName & ".wmf"
+          fileName = fileName & ".tga"
         Case 15
-          fileName = fileName & ".emf"
+          fileName = fileName & ".wmf"
         Case 16
-          fileName = fileName & ".clp"
+          fileName = fileName & ".emf"
         Case 17
+          fileName = fileName & ".clp"
+        Case 18
           fileName = fileName & ".png"
         Case 19
           fileName = fileName & ".fax"
@@ -676,9 +674,13 @@ Public Class AnnoView
         sfd.DefaultExt = ".tif"
         result = sfd.ShowDialog()
         If result = DialogResult.OK Then
-          ' This view is removed from viewList whatever SaveAs returns.
+          ' A save that did not happen keeps the form open, like Cancel.
           SaveAs(sfd.FileName, New Integer() {1, 2, 4, 5}(sfd.FilterIndex - 1))
-          myDoc.viewList.Remove(Me)
+          If myDoc.isDirty Then
+            CType(e, CancelEventArgs).Cancel = True
+          Else
+            myDoc.viewList.Remove(Me)
+          End If
         ElseIf result = DialogResult.Cancel Then
           ' Cancelling the file dialog keeps the form open, just like Cancel in the first
           ' prompt.

@@ -347,6 +347,7 @@ Partial Public Class Form1
         If lDIB > 0 Then
             AnnoCtl.Tiff.hDib = lDIB
             UpdateMenu()
+            AnnoCtl.GetDocument().isDirty = True
         End If
     End Sub
 

@@ -41,21 +41,24 @@ Partial Public Class Form1
                     Cret = ImagOCX.InsertTiffImage(m_Doc.GetDocument().szFileName, pImg, 201, False, 1, FormInsMove.m_ImageTo, FormInsMove.m_bIsFast, False)
                     If Cret = False Then
                         MsgBox("Error in 'Insert/Move' method")
-                    End If
-                    Cret = ImagOCX.DeleteTiffImage(m_Doc.GetDocument().szFileName, FormInsMove.m_ImageFrom - 1, FormInsMove.m_bIsFast)
-                    If Cret = False Then
-                        MsgBox("Error in 'Insert/Move' method")
+                    Else
+                        ' The page is removed only once its copy is in.
+                        Cret = ImagOCX.DeleteTiffImage(m_Doc.GetDocument().szFileName, FormInsMove.m_ImageFrom - 1, FormInsMove.m_bIsFast)
+                        If Cret = False Then
+                            MsgBox("Error in 'Insert/Move' method")
+                        End If
                     End If
                 Else
                     Cret = ImagOCX.InsertTiffImage(m_Doc.GetDocument().szFileName, pImg, 201, False, 1, FormInsMove.m_ImageTo - 1, FormInsMove.m_bIsFast, False)
                     If Cret = False Then
                         MsgBox("Error in 'Insert/Move' method")
-                    End If
-                    ' Inserting at To-1, at or before the old page, shifted that page from From-1
-                    ' up to From.
-                    Cret = ImagOCX.DeleteTiffImage(m_Doc.GetDocument().szFileName, FormInsMove.m_ImageFrom, FormInsMove.m_bIsFast)
-                    If Cret = False Then
-                        MsgBox("Error in 'Insert/Move' method")
+                    Else
+                        ' Inserting at To-1, at or before the old page, shifted that page from From-1
+                        ' up to From.
+                        Cret = ImagOCX.DeleteTiffImage(m_Doc.GetDocument().szFileName, FormInsMove.m_ImageFrom, FormInsMove.m_bIsFast)
+                        If Cret = False Then
+                            MsgBox("Error in 'Insert/Move' method")
+                        End If
                     End If
                 End If
                 ' Index To-1 is where the moved page now sits in both branches.

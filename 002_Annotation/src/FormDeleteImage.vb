@@ -62,13 +62,18 @@ Public Class FormDeleteImage
 		
 		' Stored 0-based, like the index passed above.
 		DeletedImage = it - 1
-        pView.m_nNumOfPages = pView.m_nNumOfPages - 1
-        ' If the last page was deleted, the current page moves to the new last one. For example,
-        ' deleting page 5 of 5 leaves index 3; deleting the only page leaves -1.
-        If it > pView.m_nNumOfPages Then
-            it = pView.m_nNumOfPages
+        ' The page count and current page change only when the delete reports success.
+        If iOK Then
+            pView.m_nNumOfPages = pView.m_nNumOfPages - 1
+            ' If the last page was deleted, the current page moves to the new last one. For example,
+            ' deleting page 5 of 5 leaves index 3; deleting the only page leaves -1.
+            If it > pView.m_nNumOfPages Then
+                it = pView.m_nNumOfPages
+            End If
+            pView.m_nCurrentImage = it - 1
+        Else
+            MessageBox.Show("Delete Image aborted or error!", "Image SDK", MessageBoxButtons.OK)
         End If
-		pView.m_nCurrentImage = it - 1
 		Me.Close()
 		
 	End Sub

@@ -107,9 +107,11 @@ Public Class FormInsert
         Me.Cursor = Cursors.Default
 
         If res Then
-            ' The page count grows only when the insert reports success.
+            ' The page count grows only when the insert reports success; the new image, at index
+            ' nIndex, becomes the current page.
             x.m_nNumOfPages = x.m_nNumOfPages + 1
-            x.Tiff.ImageNumber = nIndex - 1
+            x.Tiff.ImageNumber = nIndex
+            x.m_nCurrentImage = nIndex
         Else
             MessageBox.Show("Insert Image aborted or error!", "Image SDK", MessageBoxButtons.OK)
         End If

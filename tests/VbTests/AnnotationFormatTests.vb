@@ -147,8 +147,8 @@ Public Class AnnotationFormatTests
                                              End Sub))
         Menu(main.MenuInsertImage, steps.ToArray())
         Assert.Equal({60, 120, 60, 30}, Widths(path))
-        Open(path, 3)
         Assert.Equal(path & " - 4:1", View.Text)
+        Assert.Equal(0, CInt(View.Tiff.ImageNumber))
     End Sub
 
     <Fact>
@@ -160,6 +160,15 @@ Public Class AnnotationFormatTests
         Menu(main.MenuDeleteImage, steps.ToArray())
         Assert.Equal({120, 30}, Widths(path))
         Assert.Equal(path & " - 2:1", View.Text)
+
+        ' A page that another view of the file has deleted is refused; the view keeps its count.
+        Dim first As Form = View
+        Open(path, 3)
+        Menu(main.MenuDeleteImage, Click(Of FormDeleteImage)("OK", Sub(f) f.editInsIndex.Text = "2"))
+        first.Activate()
+        Application.DoEvents()
+        Menu(main.MenuDeleteImage, Refused(Of FormDeleteImage)("Delete Image aborted or error!", Sub(f, s) f.editInsIndex.Text = s, "2").ToArray())
+        Assert.Equal(path & " - 2:1", first.Text)
     End Sub
 
     <Fact>
@@ -185,5 +194,14 @@ Public Class AnnotationFormatTests
                                                                      f.editMovTo.Text = "1"
                                                                  End Sub))
         Assert.Equal({120, 60, 30}, Widths(path))
+
+        ' Moving page 1 behind a page that another view has deleted fails, and page 1 stays.
+        Dim first As Form = View
+        Open(path, 3)
+        Menu(main.MenuDeleteImage, Click(Of FormDeleteImage)("OK", Sub(f) f.editInsIndex.Text = "3"))
+        first.Activate()
+        Application.DoEvents()
+        Menu(main.MenuInsertMove, Click(Of FormInsertMove)("OK"), Answer("Error in 'Insert/Move' method", DialogResult.OK))
+        Assert.Equal({120, 60}, Widths(path))
     End Sub
 End Class

@@ -98,11 +98,18 @@ Public Class AnnotationDocumentTests
 
     <Fact>
     Public Sub CloseAsksToSaveAChangedImageAndTheLastCloseHidesTheImageMenus()
-        Open(MakeImage("close.bmp"), 4)
+        Dim path As String = MakeImage("close.bmp")
+        Open(path, 4)
         main.MenuIFHoriz.PerformClick()
+        ' A Save that can't write (a folder has taken the file's place) leaves the image changed.
+        File.Delete(path)
+        Directory.CreateDirectory(path)
+        main.MenuSave.PerformClick()
         Menu(main.MenuExit, Answer("Do you want to Save changes ?", DialogResult.Cancel))
         Assert.True(main.Visible)
         Menu(main.MenuClose, Answer("Do you want to Save changes ?", DialogResult.Cancel))
+        Menu(main.MenuClose, Answer("Do you want to Save changes ?", DialogResult.Yes), ChooseFile(IO.Path.Combine(dir, "no.cal"), 4),
+             Answer("The image must be Monochrome.", DialogResult.No), Answer("Error saving file.", DialogResult.OK))
         Assert.Single(main.MdiChildren)
         Dim saved As String = IO.Path.Combine(dir, "closed.jpg")
         Menu(main.MenuClose, Answer("Do you want to Save changes ?", DialogResult.Yes), ChooseFile(saved, 3))
@@ -227,6 +234,7 @@ Public Class AnnotationViewTests
         Assert.True(main.MenuIC32to24.Enabled And Not main.MenuIRotate.Enabled)
         main.MenuIC32to24.PerformClick()
         Assert.Equal(24, View.Tiff.ColorDepth)
+        Assert.True(View.GetDocument().isDirty)
         Assert.Equal(Color.FromArgb(255, 0, 0), Pixel(30, 20))
 
         ' A click on another view (Mono's MdiClient.ActivateChild, which raises no MdiChildActivate) brings its menu states.
