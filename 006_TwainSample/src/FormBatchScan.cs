@@ -506,7 +506,7 @@ public class FormBatchScan : System.Windows.Forms.Form {
       else
       {
          // A depth the device does not support gives an empty list here. A stored iFileFormat
-         // missing from the dictionary leaves nothing selected, so OK keeps the old iFileFormat.
+         // missing from the dictionary gives way to the first format below.
          if(rdBW.Checked && m_params.bBWSupported)
          {
             foreach (KeyValuePair<int, string> dict in m_params.dictBWFormats)
@@ -542,6 +542,10 @@ public class FormBatchScan : System.Windows.Forms.Form {
                }
             }
          }
+      }
+      if (cbFileFormat.SelectedIndex < 0 && cbFileFormat.Items.Count > 0)
+      {
+         cbFileFormat.SelectedIndex = 0;
       }
       // An empty list disables the combo, so SelectedItem stays null on OK.
       cbFileFormat.Enabled = cbFileFormat.Items.Count > 0;
@@ -703,7 +707,7 @@ public class FormBatchScan : System.Windows.Forms.Form {
       // We'll use C#'s Save File Dialog to select files
       //
 
-      SaveFileDialog dlg = new SaveFileDialog();
+      using SaveFileDialog dlg = new SaveFileDialog();
       dlg.Title = "Specify the Output File";
       if(m_bHWBatchScan) {
          // iFileFormat tracks the combo through SelectedIndexChanged, so the filter follows the

@@ -465,7 +465,7 @@ namespace TwainSample
 
                     // Setting SelectedIndex raises SelectedIndexChanged, which stores the same
                     // format again and rewrites the extension in EDTFILE. If no key matches
-                    // iFileFormat, nothing is selected.
+                    // iFileFormat, the first format is selected below.
                     if (pair.Key == m_params.iFileFormat)
                     {
                         cbFileFormat.SelectedIndex = iIndex;
@@ -497,6 +497,12 @@ namespace TwainSample
                         cbFileFormat.SelectedIndex = iIndex;
                     }
                 }
+            }
+
+            // A format the checked depth lacks gives way to the first one it offers.
+            if (cbFileFormat.SelectedIndex < 0 && cbFileFormat.Items.Count > 0)
+            {
+                cbFileFormat.SelectedIndex = 0;
             }
         }
 
@@ -662,7 +668,7 @@ namespace TwainSample
         private void BTNBROWSE_Click(object sender, System.EventArgs e)
         {
             //Show the file selection dialog
-            SaveFileDialog scanSaver = new SaveFileDialog();
+            using SaveFileDialog scanSaver = new SaveFileDialog();
             scanSaver.Title = "Specify the Output File";
             // Filter and extension follow the format last picked in the combo box, which its
             // change handler stores in iFileFormat.

@@ -78,6 +78,10 @@ namespace CsTests
                 Click<FormScan>("OK"));
             Assert.Equal(new byte[] { 0xFF, 0xD8 }, File.ReadAllBytes(file).Take(2));
             Assert.Equal(new Size(850, 1100), ImageIO.Load(file, 0).Size);
+
+            // Black and white offers no JPEG: the first format it offers, TIFF, takes its place.
+            Command("Scan to File...", Click<FormScan>("OK", f => Field<RadioButton>(f, "rdBW").Checked = true));
+            Assert.Equal(1, DibTable.Depth(TiffIO.ReadAll(Path.ChangeExtension(file, "tif")).Single().Image));
         }
 
         [Fact]
