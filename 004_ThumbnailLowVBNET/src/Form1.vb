@@ -10,6 +10,7 @@ Public Class Form1
     Dim ThumbBrowserHandler As Integer       'Browser Handler (it is returned by the InitThumbnailBrowser Function)
 
     Dim ImageArray As Array 'Array stores the 10 preview image object
+    Private Declare Function DeleteObject Lib "gdi32" (ByVal hObject As IntPtr) As Boolean
     Sub New()
         MyBase.New()
 
@@ -162,6 +163,8 @@ Public Class Form1
             ' Uses i - 1 so each bitmap lands in the same cell it was first drawn in when the
             ' event arrived.
             ThumbBrowser.DisplayThumbnail(ThumbBrowserHandler, GroupBox1.Handle, 20 + (ImgWidth + 20) * ((i - 1) Mod 5), 35 + (ImgHeight + 20) * ((i - 1) \ 5), pHandle)
+            ' The GDI bitmap made for this paint is released once drawn.
+            DeleteObject(pHandle)
         Next
 
     End Sub

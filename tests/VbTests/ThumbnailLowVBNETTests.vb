@@ -46,6 +46,12 @@ Public Class ThumbnailLowVBNETTests
             Drive(AddressOf form.Button1.PerformClick, Pick(twelve, "OK"))
             Assert.Equal("The first 10 images in the '" & twelve & "' directory", form.GroupBox1.Text)
             Assert.Equal(Color.Red.ToArgb(), Cell(form, 9).ToArgb())
+            ' Each repaint's GDI bitmaps (libgdiplus images here, 25 KB apiece) are released: 200 repaints would hold 50 MB.
+            Dim before As Long = Diagnostics.Process.GetCurrentProcess().WorkingSet64
+            For i As Integer = 1 To 200
+                form.GroupBox1.Refresh()
+            Next
+            Assert.InRange(Diagnostics.Process.GetCurrentProcess().WorkingSet64 - before, Long.MinValue, 20000000L)
 
             Drive(AddressOf form.Button1.PerformClick, Pick(three, "Cancel"))
             form.Refresh()
