@@ -789,7 +789,8 @@ Partial Public Class Form1
 
     ''' <summary>
     ''' A modified page is offered for saving before the page changes: Yes saves, No drops the
-    ''' changes, and Cancel, also returned when the box is closed, stays on the current page.
+    ''' changes, and Cancel, also returned when the box is closed, stays on the current page, as
+    ''' does a save that fails.
     ''' </summary>
     Private Sub PageForward()
         Dim view As AnnoView = CType(Me.ActiveMdiChild, AnnoView)
@@ -801,6 +802,9 @@ Partial Public Class Form1
 
             If (Me.DialogResult = DialogResult.Yes) Then
                 view.Save()
+                If (Doc.isDirty = True) Then
+                    Exit Sub
+                End If
                 Doc.isDirty = False
             ElseIf (Me.DialogResult = DialogResult.No) Then
                 Doc.isDirty = False
@@ -823,6 +827,9 @@ Partial Public Class Form1
 
             If (Me.DialogResult = DialogResult.Yes) Then
                 view.Save()
+                If (Doc.isDirty = True) Then
+                    Exit Sub
+                End If
                 Doc.isDirty = False
             ElseIf (Me.DialogResult = DialogResult.No) Then
                 Doc.isDirty = False

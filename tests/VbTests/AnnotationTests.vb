@@ -94,6 +94,14 @@ Public Class AnnotationDocumentTests
         Menu(main.MenuVPagePrev, Answer("Do you want to save the modified picture?", DialogResult.No))
         Assert.Equal(path & " - 3:2", View.Text)
         Assert.Equal(30, ImagingSdkStubs.ImageIO.Load(path, 2).Width)
+
+        ' A page whose save fails (a folder has taken the file's place) stays shown and changed.
+        main.MenuIR90.PerformClick()
+        File.Delete(path)
+        Directory.CreateDirectory(path)
+        Menu(main.MenuVPageNext, Answer("Do you want to save the modified picture?", DialogResult.Yes))
+        Assert.Equal(path & " - 3:2", View.Text)
+        Assert.True(View.GetDocument().isDirty)
     End Sub
 
     <Fact>
