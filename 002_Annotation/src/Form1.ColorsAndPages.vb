@@ -386,7 +386,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub MenuItem10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuReorder.Click
+    Private Sub MenuReorder_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuReorder.Click
         Dim bitiff As Object
         Dim anView As AnnoView
         anView = ActiveMdiChild

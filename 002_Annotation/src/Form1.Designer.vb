@@ -19,7 +19,7 @@ Partial Public Class Form1
         Me.MenuSave = New System.Windows.Forms.MenuItem
         Me.MenuSaveAs = New System.Windows.Forms.MenuItem
         Me.MenuItem5 = New System.Windows.Forms.MenuItem
-        Me.MenuItem10 = New System.Windows.Forms.MenuItem
+        Me.MenuPrinterSetup = New System.Windows.Forms.MenuItem
         Me.MenuPrint = New System.Windows.Forms.MenuItem
         Me.MenuItem8 = New System.Windows.Forms.MenuItem
         Me.MenuAcquire = New System.Windows.Forms.MenuItem
@@ -58,7 +58,7 @@ Partial Public Class Form1
         Me.MenuIDither = New System.Windows.Forms.MenuItem
         Me.MenuItem2 = New System.Windows.Forms.MenuItem
         Me.MenuClustered = New System.Windows.Forms.MenuItem
-        Me.MenuItem6 = New System.Windows.Forms.MenuItem
+        Me.MenuDispersed = New System.Windows.Forms.MenuItem
         Me.MenuIHalftone = New System.Windows.Forms.MenuItem
         Me.MenuIScale = New System.Windows.Forms.MenuItem
         Me.MenuItem1 = New System.Windows.Forms.MenuItem
@@ -99,7 +99,7 @@ Partial Public Class Form1
         Me.MenuCascade = New System.Windows.Forms.MenuItem
         Me.MenuTile = New System.Windows.Forms.MenuItem
         Me.MenuHelp = New System.Windows.Forms.MenuItem
-        Me.MenuItem12 = New System.Windows.Forms.MenuItem
+        Me.MenuOnlineHelp = New System.Windows.Forms.MenuItem
         Me.MenuAbout = New System.Windows.Forms.MenuItem
         Me.MenuItem18 = New System.Windows.Forms.MenuItem
         Me.MenuItem22 = New System.Windows.Forms.MenuItem
@@ -147,7 +147,7 @@ Partial Public Class Form1
         'MenuFile
         '
         Me.MenuFile.Index = 0
-        Me.MenuFile.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuOpen, Me.MenuClose, Me.MenuSave, Me.MenuSaveAs, Me.MenuItem5, Me.MenuItem10, Me.MenuPrint, Me.MenuItem8, Me.MenuAcquire, Me.MenuSelectTWAIN, Me.MenuItem3, Me.MenuExit})
+        Me.MenuFile.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuOpen, Me.MenuClose, Me.MenuSave, Me.MenuSaveAs, Me.MenuItem5, Me.MenuPrinterSetup, Me.MenuPrint, Me.MenuItem8, Me.MenuAcquire, Me.MenuSelectTWAIN, Me.MenuItem3, Me.MenuExit})
         Me.MenuFile.Text = "&File"
         '
         'MenuOpen
@@ -175,10 +175,10 @@ Partial Public Class Form1
         Me.MenuItem5.Index = 4
         Me.MenuItem5.Text = "-"
         '
-        'MenuItem10
+        'MenuPrinterSetup
         '
-        Me.MenuItem10.Index = 5
-        Me.MenuItem10.Text = "Printer Setup"
+        Me.MenuPrinterSetup.Index = 5
+        Me.MenuPrinterSetup.Text = "Printer Setup"
         '
         'MenuPrint
         '
@@ -371,7 +371,7 @@ Partial Public Class Form1
         'MenuItem2
         '
         Me.MenuItem2.Index = 1
-        Me.MenuItem2.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuClustered, Me.MenuItem6})
+        Me.MenuItem2.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuClustered, Me.MenuDispersed})
         Me.MenuItem2.Text = "&Ordered Dithering"
         '
         'MenuClustered
@@ -379,10 +379,10 @@ Partial Public Class Form1
         Me.MenuClustered.Index = 0
         Me.MenuClustered.Text = "Clustered-Dot Dithering"
         '
-        'MenuItem6
+        'MenuDispersed
         '
-        Me.MenuItem6.Index = 1
-        Me.MenuItem6.Text = "Dispersed-Dot Dithering"
+        Me.MenuDispersed.Index = 1
+        Me.MenuDispersed.Text = "Dispersed-Dot Dithering"
         '
         'MenuIHalftone
         '
@@ -586,13 +586,13 @@ Partial Public Class Form1
         'MenuHelp
         '
         Me.MenuHelp.Index = 6
-        Me.MenuHelp.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuItem12, Me.MenuAbout})
+        Me.MenuHelp.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuOnlineHelp, Me.MenuAbout})
         Me.MenuHelp.Text = "&Help"
         '
-        'MenuItem12
+        'MenuOnlineHelp
         '
-        Me.MenuItem12.Index = 0
-        Me.MenuItem12.Text = "&Online Help"
+        Me.MenuOnlineHelp.Index = 0
+        Me.MenuOnlineHelp.Text = "&Online Help"
         '
         'MenuAbout
         '

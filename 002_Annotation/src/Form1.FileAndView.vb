@@ -336,7 +336,7 @@ Partial Public Class Form1
         MenuIScale.Enabled = False
         MenuISkew.Enabled = False
         MenuClustered.Enabled = False
-        MenuItem6.Enabled = False
+        MenuDispersed.Enabled = False
         MenuIC32to24.Enabled = False
         MenuIBriContrast.Enabled = False
         MenuIDesaturate.Enabled = False
@@ -364,7 +364,7 @@ Partial Public Class Form1
         If depth = 8 Then
             MenuIC8to24.Enabled = True
             MenuClustered.Enabled = True
-            MenuItem6.Enabled = True
+            MenuDispersed.Enabled = True
         End If
         If depth = 1 Then
             MenuICMonotoGray.Enabled = True

@@ -309,7 +309,7 @@ Partial Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' This handler and MenuItem6_Click open the same DitherNew dialog and differ only in mode,
+    ''' This handler and MenuDispersed_Click open the same DitherNew dialog and differ only in mode,
     ''' True here and False there.
     ''' </summary>
     Private Sub MenuClustered_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuClustered.Click
@@ -320,7 +320,7 @@ Partial Public Class Form1
         UpdateMenu()
     End Sub
 
-    Private Sub MenuItem6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem6.Click
+    Private Sub MenuDispersed_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuDispersed.Click
         Dim formA As DitherNew = New DitherNew
         formA.pparent = Me
         formA.mode = False

@@ -82,11 +82,11 @@ Partial Public Class Form1
     End Sub
 
 
-    Private Sub MenuItem10_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem10.Click
+    Private Sub MenuPrinterSetup_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuPrinterSetup.Click
         PrinterSetup()
     End Sub
 
-    Private Sub MenuItem12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem12.Click
+    Private Sub MenuOnlineHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuOnlineHelp.Click
         Process.Start("http://www.imaging-vendor.example/Help/Tools/Image%20OCX%20webhelp/WebHelp/Image_SDK_VB_Net_Sample.htm")
     End Sub
 

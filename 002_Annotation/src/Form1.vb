@@ -13,7 +13,7 @@ Partial Public Class Form1
     Dim m_bLoaded As Boolean
     Dim pDev As Long
     Dim PrinterName As String
-    Friend WithEvents MenuItem12 As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuOnlineHelp As System.Windows.Forms.MenuItem
     Public Sub New()
         MyBase.New()
         ' Set before InitializeComponent so this field already refers to this form during
@@ -235,9 +235,9 @@ Partial Public Class Form1
     Friend WithEvents MenuIInvert As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem2 As System.Windows.Forms.MenuItem
     Friend WithEvents MenuClustered As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem6 As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuDispersed As System.Windows.Forms.MenuItem
     Friend WithEvents MenuReorder As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem10 As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuPrinterSetup As System.Windows.Forms.MenuItem
     Friend WithEvents MenuTools As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem21 As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem18 As System.Windows.Forms.MenuItem

@@ -28,7 +28,7 @@ Public Class AnnotationImageTests
         Assert.Equal(Color.FromArgb(255, 255, 255), Pixel(110, 70))
         Assert.True(Enumerable.Range(20, 20).Count(Function(x) Pixel(x, 20).R = 0) > 10)
 
-        For Each item As MenuItem In {main.MenuClustered, main.MenuItem6}
+        For Each item As MenuItem In {main.MenuClustered, main.MenuDispersed}
             Open(MakeImage("gray.tif", 8), 3)
             Menu(item, Click(Of DitherNew)("OK"))
             Assert.Equal(1, View.Tiff.ColorDepth)

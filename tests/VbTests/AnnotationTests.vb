@@ -342,7 +342,7 @@ Public Class AnnotationPrintTests
         cupsSetServer(IO.Path.Combine(dir, "cups.sock"))
         Try
             Open(MakeImage("print.bmp"), 4)
-            Menu(main.MenuItem10, Ui.Click(Of frmPrinterChoose)("OK", Sub(f) Assert.Equal(Printing.PrinterSettings.InstalledPrinters.Count, f.comboBox1.Items.Count)))
+            Menu(main.MenuPrinterSetup, Ui.Click(Of frmPrinterChoose)("OK", Sub(f) Assert.Equal(Printing.PrinterSettings.InstalledPrinters.Count, f.comboBox1.Items.Count)))
             Menu(main.MenuPrint, Answer("Before you can print, you need to install a printer.", DialogResult.OK))
         Finally
             cupsSetServer(Nothing)
