@@ -123,7 +123,7 @@ Partial Public Class Form1
         Dim lChannel4 As Long
 
         Dim fileName As String
-        Dim nChannels As Integer
+        Dim colorSpace As Integer
         Dim nNewDimPage As Integer
         Dim i As Integer
         Dim formatName As String = ""
@@ -143,10 +143,10 @@ Partial Public Class Form1
         If iDestHandle > 0 Then
             'get format of the dib
             bidib = CreateObject("BIDIB.BIDIBCtrl.1")
-            nChannels = bidib.GetDIBColorSpace(iDestHandle)
+            colorSpace = bidib.GetDIBColorSpace(iDestHandle)
             bidib = Nothing
             'only 24 bit dib is accepted.
-            If GetFormatFromFlag(nChannels) <> 1 Then
+            If GetFormatFromFlag(colorSpace) <> 1 Then
                 MessageBox.Show("The image must be in RGB color format.", "Image SDK", MessageBoxButtons.OK)
                 Exit Sub
             End If
@@ -198,11 +198,11 @@ Partial Public Class Form1
     ''' and every other value becomes 1. The range 2 to 9 is the same one SplitRGBImage names, and
     ''' both split routines accept only a result of 1.
     ''' </summary>
-    Private Function GetFormatFromFlag(ByVal a As Long) As Long
+    Private Function GetFormatFromFlag(ByVal flag As Long) As Long
 
-        Select Case a
+        Select Case flag
             Case 10 To 17
-                Return (a - 10 + 2)
+                Return (flag - 10 + 2)
             Case Else
                 Return (1)
         End Select
@@ -219,18 +219,18 @@ Partial Public Class Form1
         Dim lChannel4 As Long
 
         Dim fileName As String
-        Dim nChannels As Integer
+        Dim colorSpace As Integer
         Dim nNewDimPage As Integer
         Dim i As Integer
         Dim formatName As String = ""
         Dim myDoc As AnnoDoc
         Dim myView As AnnoView
         Dim bInvert As Boolean
-        Dim c2 As String = ""
-        Dim c3 As String = ""
-        Dim c4 As String = ""
+        Dim suffix1 As String = ""
+        Dim suffix2 As String = ""
+        Dim suffix3 As String = ""
 
-        Dim ch4 As String = ""
+        Dim suffix4 As String = ""
         Dim pageName As String = ""
 
         myView = ActiveMdiChild
@@ -243,10 +243,10 @@ Partial Public Class Form1
         If iDestHandle > 0 Then
             'get format of the dib
             bidib = CreateObject("BIDIB.BIDIBCtrl.1")
-            nChannels = bidib.GetDIBColorSpace(iDestHandle)
+            colorSpace = bidib.GetDIBColorSpace(iDestHandle)
             bidib = Nothing
             'only 24 bit dib is accepted.
-            If GetFormatFromFlag(nChannels) <> 1 Then
+            If GetFormatFromFlag(colorSpace) <> 1 Then
                 MessageBox.Show("The image must be in RGB color format.", "Image SDK", MessageBoxButtons.OK)
                 Exit Sub
             End If
@@ -265,42 +265,42 @@ Partial Public Class Form1
                 bInvert = myView.Tiff.Invert
 
                 ' Picks the page-name suffix for each output channel; iFormat uses the same
-                ' numbers GetFormatFromFlag returns for 10 to 17. Only format 4 sets ch4, so a
+                ' numbers GetFormatFromFlag returns for 10 to 17. Only format 4 sets suffix4, so a
                 ' fourth page in any other format is named with the file name alone.
                 Select Case iFormat
                     Case 2
-                        c2 = " - YUV_Y"
-                        c3 = " - YUV_U"
-                        c4 = " - YUV_V"
+                        suffix1 = " - YUV_Y"
+                        suffix2 = " - YUV_U"
+                        suffix3 = " - YUV_V"
                     Case 3
-                        c2 = " - CMY_C"
-                        c3 = " - CMY_M"
-                        c4 = " - CMY_Y"
+                        suffix1 = " - CMY_C"
+                        suffix2 = " - CMY_M"
+                        suffix3 = " - CMY_Y"
                     Case 4
-                        c2 = " - CMYK_C"
-                        c3 = " - CMYK_M"
-                        c4 = " - CMYK_Y"
-                        ch4 = " - CMYK_K"
+                        suffix1 = " - CMYK_C"
+                        suffix2 = " - CMYK_M"
+                        suffix3 = " - CMYK_Y"
+                        suffix4 = " - CMYK_K"
                     Case 5
-                        c2 = " - YIQ_Y"
-                        c3 = " - YIQ_I"
-                        c4 = " - YIQ_Q"
+                        suffix1 = " - YIQ_Y"
+                        suffix2 = " - YIQ_I"
+                        suffix3 = " - YIQ_Q"
                     Case 6
-                        c2 = " - HSV_H"
-                        c3 = " - HSV_S"
-                        c4 = " - HSV_V"
+                        suffix1 = " - HSV_H"
+                        suffix2 = " - HSV_S"
+                        suffix3 = " - HSV_V"
                     Case 7
-                        c2 = " - HSI_H"
-                        c3 = " - HSI_S"
-                        c4 = " - HSI_I"
+                        suffix1 = " - HSI_H"
+                        suffix2 = " - HSI_S"
+                        suffix3 = " - HSI_I"
                     Case 8
-                        c2 = " - XYZ_X"
-                        c3 = " - XYZ_Y"
-                        c4 = " - XYZ_Z"
+                        suffix1 = " - XYZ_X"
+                        suffix2 = " - XYZ_Y"
+                        suffix3 = " - XYZ_Z"
                     Case 9
-                        c2 = " - LAB_L"
-                        c3 = " - LAB_A"
-                        c4 = " - LAB_B"
+                        suffix1 = " - LAB_L"
+                        suffix2 = " - LAB_A"
+                        suffix3 = " - LAB_B"
 
                 End Select
 
@@ -309,13 +309,13 @@ Partial Public Class Form1
                 For i = 0 To nNewDimPage - 1
                     Select Case i
                         Case 0
-                            pageName = fileName + c2
+                            pageName = fileName + suffix1
                         Case 1
-                            pageName = fileName + c3
+                            pageName = fileName + suffix2
                         Case 2
-                            pageName = fileName + c4
+                            pageName = fileName + suffix3
                         Case 3
-                            pageName = fileName + ch4
+                            pageName = fileName + suffix4
                     End Select
                     myDoc = CreateDocument()
                     myDoc.isDirty = True

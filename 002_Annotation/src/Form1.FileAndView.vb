@@ -196,7 +196,7 @@ Partial Public Class Form1
         Dim view As AnnoView = CType(Me.ActiveMdiChild, AnnoView)
 
         Dim ImageCount As Integer
-        Dim BIIMAGE As Object
+        Dim objTiffFile As Object
 
         ' After the last child closes, fall back to the empty-window state.
         If view Is Nothing Then
@@ -387,15 +387,15 @@ Partial Public Class Form1
             ' A TIFF control is created on every refresh only to count the images in the file; the
             ' page insert, delete, move and reorder commands need at least one, and the object is
             ' released right after.
-            BIIMAGE = CreateObject("BITIFF.BITiffCtrl.1")
-            ImageCount = BIIMAGE.GetNumberOfImagesInTiffFile(view.GetDocument().szFileName)
+            objTiffFile = CreateObject("BITIFF.BITiffCtrl.1")
+            ImageCount = objTiffFile.GetNumberOfImagesInTiffFile(view.GetDocument().szFileName)
             If ImageCount > 0 Then
                 MenuInsertImage.Enabled = True
                 MenuDeleteImage.Enabled = True
                 MenuInsertMove.Enabled = True
                 MenuReorder.Enabled = True
             End If
-            BIIMAGE = Nothing
+            objTiffFile = Nothing
         End If
 
         ' Halftone and dither leave out 1-bit images as well as 32-bit ones.
@@ -470,10 +470,10 @@ Partial Public Class Form1
         ofile.CheckPathExists = True
         ofile.InitialDirectory = GetInitialOpenDir()
 
-        Dim OpenType As DialogResult = ofile.ShowDialog()
+        Dim result As DialogResult = ofile.ShowDialog()
 
 
-        If OpenType = DialogResult.OK Then
+        If result = DialogResult.OK Then
             ' UpdateMenu sets only checks and enabled states, never visibility, so the menus
             ' hidden while no child was open have to be shown here.
             If ActiveMdiChild Is Nothing Then
@@ -569,9 +569,9 @@ Partial Public Class Form1
 
         Dim ofile As New SaveFileDialog()
         ofile.Filter = filters
-        Dim SaveType As DialogResult = ofile.ShowDialog()
+        Dim result As DialogResult = ofile.ShowDialog()
 
-        If SaveType = DialogResult.OK Then
+        If result = DialogResult.OK Then
             view.SaveAs(ofile.FileName, ofile.FilterIndex)
             UpdateMenu()
         End If
@@ -589,7 +589,7 @@ Partial Public Class Form1
     ''' happens and no message is shown. PrintDIBPage is called once, for the page in gnPageList(0).
     ''' </summary>
     Private Sub PrintCommand(ByVal pDev As Integer)
-        Dim printtype As Object
+        Dim objPrint As Object
 
         Dim ghDIB As Long
         Dim ghWndImage As Long
@@ -609,16 +609,16 @@ Partial Public Class Form1
 
         If (PrinterSettings.InstalledPrinters.Count > 0) Then
             If (ghDIB <> 0) Then
-                printtype = CreateObject("BIPRINT.BIPrintCtrl.1")
-                printtype.PrepareToPrintEx(pDev, PrinterName, ghWndImage, _
+                objPrint = CreateObject("BIPRINT.BIPrintCtrl.1")
+                objPrint.PrepareToPrintEx(pDev, PrinterName, ghWndImage, _
                 view.GetDocument().szFileName, gnNumOfPages, _
                 1, True, False, False, _
                 False, False, False, False, _
                 True, False)
-                printtype.PrintDIBPage(ghDIB, _
+                objPrint.PrintDIBPage(ghDIB, _
                 gnPageList(0), 1, 0, 0)
-                printtype.EndPrint()
-                printtype = Nothing
+                objPrint.EndPrint()
+                objPrint = Nothing
 
             End If
         Else

@@ -16,7 +16,7 @@ Public Class FormDeleteImage
 	End Sub
 	
 	Private Sub ButtonOK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ButtonOK.Click
-		Dim bis As Boolean
+		Dim bIsFast As Boolean
 		Dim BITiffCtrl As Object
         Dim iOK As Boolean
 		Dim hDib As Long
@@ -44,9 +44,9 @@ Public Class FormDeleteImage
 		End If
 		
 		If RBFast.Checked Then
-			bis = True
+			bIsFast = True
 		Else
-			bis = False
+			bIsFast = False
 		End If
 		
 		Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
@@ -54,7 +54,7 @@ Public Class FormDeleteImage
 		BITiffCtrl = CreateObject("BITIFF.BITiffCtrl.1")
         ' The position typed by the user is 1-based, but the control takes a 0-based index; True
         ' selects the fast, reindex-only method.
-        iOK = BITiffCtrl.DeleteTiffImage(pView.GetDocument().szFileName, it - 1, bis)
+        iOK = BITiffCtrl.DeleteTiffImage(pView.GetDocument().szFileName, it - 1, bIsFast)
 		'UPGRADE_NOTE: Object BITiffCtrl may not be destroyed until it is garbage collected.
         BITiffCtrl = Nothing
 		
