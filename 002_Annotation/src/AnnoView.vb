@@ -120,7 +120,7 @@ Public Class AnnoView
 
         Case 10
           objTiffFile = CreateObject("BITIFF.BITiffCtrl.1")
-          ok = objTiffFile.SaveDIBInDialogicTiffFile(myDoc.szFileName, newDib, 206)
+          ok = objTiffFile.SaveDIBInDialogicTiffFile(myDoc.szFileName, newDib, BIDISPLib.enumCompressionModes.COMPTYP_PANASONIC_KXFT12)
           objTiffFile = Nothing
 
         Case 11                         'DCX

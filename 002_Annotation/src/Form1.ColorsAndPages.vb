@@ -17,8 +17,8 @@ Partial Public Class Form1
         If iDestHandle > 0 Then
             bimage = CreateObject("BIIMAGE.BIImageCtrl.1")
             iDestHandle = bimage.ReplaceColor(iDestHandle, 255, 255, 255, 0, 0, 0, 0, 0, 0, CType(3, BIIMAGELib.enumDisplayModes), Me.Handle.ToInt32)
-            ' Error code 7 is the case the message below reports as a missing BIDlgs.dll.
-            If bimage.GetLastColorConvertError = CType(7, BIIMAGELib.ColorConvertErrors) Then
+            ' The display error is the case the message below reports as a missing BIDlgs.dll.
+            If bimage.GetLastColorConvertError = BIIMAGELib.ColorConvertErrors.hscDisplayError Then
                 MsgBox("The BIDlgs.dll does not exists.", _
                   MsgBoxStyle.Exclamation)
             End If
@@ -46,7 +46,7 @@ Partial Public Class Form1
             ' Same pattern as MenuIReplaceColor_Click: the DIB is replaced and the document marked
             ' dirty only when a positive handle comes back.
             iDestHandle = bimage.ColorCMYKLevels(iDestHandle, 0, 0, 0, 0, CType(3, BIIMAGELib.enumDisplayModes), Me.Handle.ToInt32)
-            If bimage.GetLastColorConvertError = CType(7, BIIMAGELib.ColorConvertErrors) Then
+            If bimage.GetLastColorConvertError = BIIMAGELib.ColorConvertErrors.hscDisplayError Then
                 MsgBox("The BIDlgs.dll does not exists.", _
                   MsgBoxStyle.Exclamation)
             End If
