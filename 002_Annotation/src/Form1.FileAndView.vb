@@ -487,11 +487,11 @@ Partial Public Class Form1
             ' new document's view active.
             Dim view As AnnoView = CType(Me.ActiveMdiChild, AnnoView)
 
-            Dim controlHeight As Double = CType(view.Tiff.Height, Double)
-            Dim imageHeight As Double = CType(view.Tiff.ImageHeight, Double)
+            Dim controlHeight As Double = view.Tiff.Height
+            Dim imageHeight As Double = view.Tiff.ImageHeight
             Dim HeightRatio As Double = controlHeight / imageHeight
-            Dim controlWidth As Double = CType(view.Tiff.Width, Double)
-            Dim imageWidth As Double = CType(view.Tiff.ImageWidth, Double)
+            Dim controlWidth As Double = view.Tiff.Width
+            Dim imageWidth As Double = view.Tiff.ImageWidth
             Dim WidthRatio As Double = controlWidth / imageWidth
 
             ' Switch to normal scale only when the control already shows more than half the image

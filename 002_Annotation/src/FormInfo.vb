@@ -36,7 +36,6 @@ Public Class FormInfo
         Dim x As AnnoView 'a MDI child window
 
         x = pparent.ActiveMdiChild
-        x = pparent.ActiveMdiChild
         fileName.Text = x.GetDocument.szFileName
         Lwidth.Text = Convert.ToString(x.Tiff.ImageWidth, 10)
         Lheight.Text = Convert.ToString(x.Tiff.ImageHeight, 10)

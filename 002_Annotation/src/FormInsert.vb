@@ -100,9 +100,9 @@ Public Class FormInsert
         Dim obj As Object
         obj = CreateObject("BITIFF.BITiffCtrl.1")
 
-        res = CType(obj.InsertTiffImage(x.GetDocument.szFileName, hdib, TCOMP_NOCOMP, _
-                                        True, NORM_BIT_ORDER, nIndex, fast_insert, _
-                                        False), Boolean)
+        res = obj.InsertTiffImage(x.GetDocument.szFileName, hdib, TCOMP_NOCOMP, _
+                                  True, NORM_BIT_ORDER, nIndex, fast_insert, _
+                                  False)
         obj = Nothing
         Me.Cursor = Cursors.Default
 

@@ -138,8 +138,7 @@ namespace AxBIIMAGELib
                 throw new AxHost.InvalidActiveXStateException(nameof(ConvertDIBColorSpace), AxHost.ActiveXInvokeKind.MethodInvoke);
             }
             // The result is passed back exactly as the component returns it.
-            long retval = ocx.ConvertDIBColorSpace(hDib, nFormatSrc, nFormatDest, bShowProgress, hParent);
-            return retval;
+            return ocx.ConvertDIBColorSpace(hDib, nFormatSrc, nFormatDest, bShowProgress, hParent);
         }
 
         /// <summary>
@@ -154,8 +153,7 @@ namespace AxBIIMAGELib
             {
                 throw new AxHost.InvalidActiveXStateException(nameof(ConvertColorSpace), AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int retval = ocx.ConvertColorSpace(ref bufferSrc, ref bufferDest, size, nFormatSrc, nFormatDest, bShowProgress, hParent);
-            return retval;
+            return ocx.ConvertColorSpace(ref bufferSrc, ref bufferDest, size, nFormatSrc, nFormatDest, bShowProgress, hParent);
         }
 
         /// <summary>
@@ -169,8 +167,7 @@ namespace AxBIIMAGELib
             {
                 throw new AxHost.InvalidActiveXStateException(nameof(ColorConvolution), AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            long retval = ocx.ColorConvolution(dib, undo, psychovisual, filter, size, fileName, ref filterBuf, ref error, iShowProgress, hParent);
-            return retval;
+            return ocx.ColorConvolution(dib, undo, psychovisual, filter, size, fileName, ref filterBuf, ref error, iShowProgress, hParent);
         }
 
         /// <summary>
@@ -184,8 +181,7 @@ namespace AxBIIMAGELib
             {
                 throw new AxHost.InvalidActiveXStateException(nameof(DitherFS4), AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            long retval = ocx.DitherFS4(hDib, nBitCount);
-            return retval;
+            return ocx.DitherFS4(hDib, nBitCount);
         }
 
         public virtual long DitherJJN(long hDib, short nBitCount)
@@ -194,8 +190,7 @@ namespace AxBIIMAGELib
             {
                 throw new AxHost.InvalidActiveXStateException(nameof(DitherJJN), AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            long retval = ocx.DitherJJN(hDib, nBitCount);
-            return retval;
+            return ocx.DitherJJN(hDib, nBitCount);
         }
 
         public virtual long DitherSmooth(long hDib, short nBitCount)
@@ -204,8 +199,7 @@ namespace AxBIIMAGELib
             {
                 throw new AxHost.InvalidActiveXStateException(nameof(DitherSmooth), AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            long retval = ocx.DitherSmooth(hDib, nBitCount);
-            return retval;
+            return ocx.DitherSmooth(hDib, nBitCount);
         }
 
         public virtual long DitherSharp(long hDib, short nBitCount)
@@ -214,8 +208,7 @@ namespace AxBIIMAGELib
             {
                 throw new AxHost.InvalidActiveXStateException(nameof(DitherSharp), AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            long retval = ocx.DitherSharp(hDib, nBitCount);
-            return retval;
+            return ocx.DitherSharp(hDib, nBitCount);
         }
 
         /// <summary>
@@ -228,8 +221,7 @@ namespace AxBIIMAGELib
             {
                 throw new AxHost.InvalidActiveXStateException(nameof(ColorHueSaturation), AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            long retval = ocx.ColorHueSaturation(hDib, hue, saturation, intensity, min, max, iShowProgress, hParent);
-            return retval;
+            return ocx.ColorHueSaturation(hDib, hue, saturation, intensity, min, max, iShowProgress, hParent);
         }
 
         /// <summary>
@@ -242,8 +234,7 @@ namespace AxBIIMAGELib
             {
                 throw new AxHost.InvalidActiveXStateException(nameof(ColorCMYKLevels), AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            long retval = ocx.ColorCMYKLevels(hDib, cyan, magenta, yellow, black, iShowProgress, hParent);
-            return retval;
+            return ocx.ColorCMYKLevels(hDib, cyan, magenta, yellow, black, iShowProgress, hParent);
         }
 
         public virtual long Desaturate(long hDib, short iShowProgress, long hParent)
@@ -252,8 +243,7 @@ namespace AxBIIMAGELib
             {
                 throw new AxHost.InvalidActiveXStateException(nameof(Desaturate), AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            long retval = ocx.Desaturate(hDib, iShowProgress, hParent);
-            return retval;
+            return ocx.Desaturate(hDib, iShowProgress, hParent);
         }
 
         /// <summary>
@@ -266,8 +256,7 @@ namespace AxBIIMAGELib
             {
                 throw new AxHost.InvalidActiveXStateException(nameof(ReplaceColor), AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            long retval = ocx.ReplaceColor(hDib, red, green, blue, intRed, intGreen, intBlue, hue, saturation, intensity, iShowProgress, hParent);
-            return retval;
+            return ocx.ReplaceColor(hDib, red, green, blue, intRed, intGreen, intBlue, hue, saturation, intensity, iShowProgress, hParent);
         }
 
         public virtual long DitherStucki(long hDib, short nBitCount)
@@ -276,8 +265,7 @@ namespace AxBIIMAGELib
             {
                 throw new AxHost.InvalidActiveXStateException(nameof(DitherStucki), AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            long retval = ocx.DitherStucki(hDib, nBitCount);
-            return retval;
+            return ocx.DitherStucki(hDib, nBitCount);
         }
 
         public virtual long DitherBurkes(long hDib, short nBitCount)
@@ -286,8 +274,7 @@ namespace AxBIIMAGELib
             {
                 throw new AxHost.InvalidActiveXStateException(nameof(DitherBurkes), AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            long retval = ocx.DitherBurkes(hDib, nBitCount);
-            return retval;
+            return ocx.DitherBurkes(hDib, nBitCount);
         }
 
         public virtual long DitherSierra(long hDib, short nBitCount)
@@ -296,8 +283,7 @@ namespace AxBIIMAGELib
             {
                 throw new AxHost.InvalidActiveXStateException(nameof(DitherSierra), AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            long retval = ocx.DitherSierra(hDib, nBitCount);
-            return retval;
+            return ocx.DitherSierra(hDib, nBitCount);
         }
 
         public virtual long DitherSA(long hDib, short nBitCount)
@@ -306,8 +292,7 @@ namespace AxBIIMAGELib
             {
                 throw new AxHost.InvalidActiveXStateException(nameof(DitherSA), AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            long retval = ocx.DitherSA(hDib, nBitCount);
-            return retval;
+            return ocx.DitherSA(hDib, nBitCount);
         }
 
         /// <summary>
@@ -320,8 +305,7 @@ namespace AxBIIMAGELib
             {
                 throw new AxHost.InvalidActiveXStateException(nameof(GammaCorrection), AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            long retval = ocx.GammaCorrection(hDib, red, green, blue, iShowProgress, hParent);
-            return retval;
+            return ocx.GammaCorrection(hDib, red, green, blue, iShowProgress, hParent);
         }
 
         /// <summary>
@@ -334,8 +318,7 @@ namespace AxBIIMAGELib
             {
                 throw new AxHost.InvalidActiveXStateException(nameof(ColorBrightnessContrast), AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            long retval = ocx.ColorBrightnessContrast(dib, brightness, contrast, bShowDialog);
-            return retval;
+            return ocx.ColorBrightnessContrast(dib, brightness, contrast, bShowDialog);
         }
 
         public virtual long DitherOrdered(long hDib, short nMatrix)
@@ -344,8 +327,7 @@ namespace AxBIIMAGELib
             {
                 throw new AxHost.InvalidActiveXStateException(nameof(DitherOrdered), AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            long retval = ocx.DitherOrdered(hDib, nMatrix);
-            return retval;
+            return ocx.DitherOrdered(hDib, nMatrix);
         }
 
         /// <summary>
@@ -357,8 +339,7 @@ namespace AxBIIMAGELib
             {
                 throw new AxHost.InvalidActiveXStateException(nameof(GetBiImageVersion), AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            string retval = ocx.GetBiImageVersion();
-            return retval;
+            return ocx.GetBiImageVersion();
         }
 
         /// <summary>
@@ -372,8 +353,7 @@ namespace AxBIIMAGELib
             {
                 throw new AxHost.InvalidActiveXStateException(nameof(SplitColorChannels), AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            short retval = ocx.SplitColorChannels(hDib, ref hDibRed, ref hDibGreen, ref hDibBlue, ref hDibBlack, iFormat);
-            return retval;
+            return ocx.SplitColorChannels(hDib, ref hDibRed, ref hDibGreen, ref hDibBlue, ref hDibBlack, iFormat);
         }
 
         /// <summary>
@@ -725,8 +705,7 @@ namespace AxBIIMAGELib
             {
                 throw new AxHost.InvalidActiveXStateException(nameof(GetLastColorConvertError), AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int retval = ocx.GetLastColorConvertError();
-            return retval;
+            return ocx.GetLastColorConvertError();
         }
 
         public virtual void RGBtoHSI(short r, short g, short b, ref short h, ref short s, ref short i)

@@ -64,7 +64,7 @@ namespace BiThumbnailLib
             // IID of the event interface whose connection point the container is asked for.
             IConnectionPoint pCP = null; Guid tmp = new Guid(new byte[] { 0x60, 0xE0, 0x38, 0x4D, 0x78, 0x7C, 0xEB, 0x4A, 0xB6, 0x8A, 0x91, 0x7A, 0x2F, 0x8E, 0x86, 0x19 });
             m_ConnectionPointContainer.FindConnectionPoint(ref tmp, out pCP);
-            m_ConnectionPoint = (IConnectionPoint)pCP;
+            m_ConnectionPoint = pCP;
             m_aEventSinkHelpers = new ArrayList();
         }
         public event _DBiThumbnailEvents_ThumbnailLoadingEventEventHandler ThumbnailLoadingEvent
@@ -85,7 +85,7 @@ namespace BiThumbnailLib
                     _DBiThumbnailEvents_SinkHelper helper = new _DBiThumbnailEvents_SinkHelper();
                     // Each handler gets its own sink and cookie, so the component calls every sink
                     // once per notification.
-                    int dwCookie = 0; m_ConnectionPoint.Advise(helper, out dwCookie); helper.m_dwCookie = dwCookie;
+                    m_ConnectionPoint.Advise(helper, out helper.m_dwCookie);
                     helper.m_ThumbnailLoadingEventDelegate = value;
                     m_aEventSinkHelpers.Add(helper);
                 }
@@ -142,7 +142,7 @@ namespace BiThumbnailLib
                     }
 
                     _DBiThumbnailEvents_SinkHelper helper = new _DBiThumbnailEvents_SinkHelper();
-                    int dwCookie = 0; m_ConnectionPoint.Advise(helper, out dwCookie); helper.m_dwCookie = dwCookie;
+                    m_ConnectionPoint.Advise(helper, out helper.m_dwCookie);
                     helper.m_ThumbnailFinishBrowsingEventDelegate = value;
                     m_aEventSinkHelpers.Add(helper);
                 }
@@ -192,7 +192,7 @@ namespace BiThumbnailLib
                     }
 
                     _DBiThumbnailEvents_SinkHelper helper = new _DBiThumbnailEvents_SinkHelper();
-                    int dwCookie = 0; m_ConnectionPoint.Advise(helper, out dwCookie); helper.m_dwCookie = dwCookie;
+                    m_ConnectionPoint.Advise(helper, out helper.m_dwCookie);
                     helper.m_ThumbnailOpenImagesEventDelegate = value;
                     m_aEventSinkHelpers.Add(helper);
                 }
