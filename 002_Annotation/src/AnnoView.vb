@@ -677,17 +677,17 @@ Public Class AnnoView
           ' A save that did not happen keeps the form open, like Cancel.
           SaveAs(sfd.FileName, New Integer() {1, 2, 4, 5}(sfd.FilterIndex - 1))
           If myDoc.isDirty Then
-            CType(e, CancelEventArgs).Cancel = True
+            e.Cancel = True
           Else
             myDoc.viewList.Remove(Me)
           End If
         ElseIf result = DialogResult.Cancel Then
           ' Cancelling the file dialog keeps the form open, just like Cancel in the first
           ' prompt.
-          CType(e, CancelEventArgs).Cancel = True
+          e.Cancel = True
         End If
       ElseIf result = DialogResult.Cancel Then
-        CType(e, CancelEventArgs).Cancel = True
+        e.Cancel = True
       ElseIf result = DialogResult.No Then
         myDoc.viewList.Remove(Me)
       End If
